@@ -23,7 +23,7 @@ Partial Public Class frmMain
             ' Contains is used, not EndsWith, so ".emq" or ".emx" anywhere in the path counts, in
             ' any letter case. Any other single argument is taken as a warehouse path.
             If eoCla.ToLower.Contains(".emq") Or eoCla.ToLower.Contains(".emx") Then
-                gb1.Text = "Browse for the SA-SAMS Database to run Query - " & eoCla.Substring(eoCla.LastIndexOf("\"), eoCla.Length + 1 - eoCla.LastIndexOf(".") - 1)
+                gb1.Text = "Browse for the SA-SAMS Database to run Query - " & eoCla.Substring(eoCla.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1, eoCla.LastIndexOf(".") - eoCla.LastIndexOf(IO.Path.DirectorySeparatorChar) - 1)
                 pnlEMQ.Visible = True
                 tpEO.BackColor = Color.FromArgb(178, 200, 178)
                 prepForm()

@@ -216,9 +216,9 @@ Partial Public Class frmMain
                                 theReport.ParameterFields("DigiSign").CurrentValues.Add(thePara)
                                 ' For example, "school.mdb" is written as "school.pdf" inside
                                 ' thePath\eoFolder.
-                                theReport.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, thePath & "\" & eoFolder & "\" & theDB.Replace(".mdb", ".pdf"))
+                                theReport.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, thePath & IO.Path.DirectorySeparatorChar & eoFolder & IO.Path.DirectorySeparatorChar & theDB.Replace(".mdb", ".pdf"))
 
-                                sendMail(thePath & "\" & eoFolder & "\" & theDB.Replace(".mdb", ".pdf"), theMatched, thMatched)
+                                sendMail(thePath & IO.Path.DirectorySeparatorChar & eoFolder & IO.Path.DirectorySeparatorChar & theDB.Replace(".mdb", ".pdf"), theMatched, thMatched)
 
                             End If
                         Else

@@ -374,7 +374,7 @@ Partial Public Class frmMain
     Private Sub niDA_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles niDA.Click
         niDA.ShowBalloonTip(60)
     End Sub
-    Public Sub status(ByVal s As String, ByVal pbv As Int16, ByVal wrking As Boolean)
+    Public Sub status(ByVal s As String, Optional ByVal pbv As Int16 = 0, Optional ByVal wrking As Boolean = False)
         lblTSS.Text = s
         PB.Value += pbv
 

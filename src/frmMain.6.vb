@@ -255,10 +255,10 @@ Partial Public Class frmMain
                                         xlWkSt.Columns.AutoFit()
                                         fp = "C:\ExportData\EMIS\"
                                         ' The file name is the lower-cased part of the path after
-                                        ' the last backslash, with ".emx" removed and ".xlsx"
+                                        ' the last path separator, with ".emx" removed and ".xlsx"
                                         ' added. For example, "C:\Q\Learners.EMX" becomes
                                         ' "learners.xlsx".
-                                        ft = ((eoCla.ToLower.Substring(eoCla.LastIndexOf("\") + 1, eoCla.Length - eoCla.LastIndexOf("\") - 1)).Replace(".emx", "")) & ".xlsx"
+                                        ft = ((eoCla.ToLower.Substring(eoCla.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1, eoCla.Length - eoCla.LastIndexOf(IO.Path.DirectorySeparatorChar) - 1)).Replace(".emx", "")) & ".xlsx"
                                         If Not Directory.Exists(fp) Then Directory.CreateDirectory(fp)
                                         ' Any earlier export with the same name is deleted first,
                                         ' so SaveAs never meets an existing file.
@@ -443,6 +443,160 @@ Partial Public Class frmMain
 
     Private Sub cbSubmission_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbSubmission.SelectedIndexChanged
         If _buildControls Then EnableDisableSubmission(prepareSubControls(loadAttachments(), False))
+    End Sub
+
+
+    ''' <summary>
+    ''' Replaces the rows in gbFiles with one row per attachment in dv: a label, a read-only box for
+    ''' the file and a browse button, kept in lbls, tbs and pbs. The group and the form grow or shrink
+    ''' to fit. doStatus reports each row in the status bar. Returns False when there is no attachment.
+    ''' </summary>
+    Private Function prepareSubControls(ByVal dv As DataView, ByVal doStatus As Boolean) As Boolean
+        For i As Integer = 0 To pbs.Length - 1
+            For Each oldCon As Control In New Control() {lbls(i), tbs(i), pbs(i)}
+                If oldCon IsNot Nothing Then
+                    gbFiles.Controls.Remove(oldCon)
+                    oldCon.Dispose()
+                End If
+            Next
+        Next
+        pbSubmit.Enabled = False
+        pbSubmit.Image = My.Resources.Res.SubmitGrey
+        pbSubmit.Cursor = Cursors.No
+        If dv Is Nothing OrElse dv.Count = 0 Then
+            lbls = New Label() {}
+            tbs = New TextBox() {}
+            pbs = New PictureBox() {}
+            Return False
+        End If
+
+        ReDim lbls(dv.Count - 1), tbs(dv.Count - 1), pbs(dv.Count - 1)
+        For i As Integer = 0 To dv.Count - 1
+            If doStatus Then status(String.Format("Adding {0}...", dv(i)("Attachment")), , True)
+            Dim y As Integer = 18 + i * 27
+            lbls(i) = New Label With {.Name = "lblATC" & i, .Text = CStr(dv(i)("Attachment")), .Location = New Point(9, y + 4), .Size = New Size(180, 13), .Font = Label2.Font, .ForeColor = Color.Black}
+            tbs(i) = New TextBox With {.Name = "tbATC" & i, .ReadOnly = True, .Location = New Point(195, y), .Size = New Size(331, 18), .Font = tbDB.Font, .Tag = dv(i)("ATC")}
+            pbs(i) = New PictureBox With {.Name = "pbATC" & i, .Image = My.Resources.Res.EOBtnB, .Location = New Point(541, y - 3), .Size = New Size(84, 25), .Cursor = Cursors.Hand, .Tag = i}
+            AddHandler pbs(i).Click, AddressOf pbs_Click
+            AddHandler pbs(i).MouseDown, AddressOf pbBrowse_MouseDown
+            AddHandler pbs(i).MouseUp, AddressOf pbBrowse_MouseUp
+            AddHandler pbs(i).MouseEnter, AddressOf pbBrowse_MouseEnter
+            AddHandler pbs(i).MouseLeave, AddressOf pbBrowse_MouseLeave
+            gbFiles.Controls.AddRange(New Control() {lbls(i), tbs(i), pbs(i)})
+        Next
+
+        Dim grow As Integer = 18 + dv.Count * 27 + 4 - gbFiles.Height
+        gbFiles.Height += grow
+        tcEO.Height += grow
+        Me.Height += grow
+        Return True
+    End Function
+
+
+    ''' <summary>
+    ''' Browses for the attachment of the clicked row. Submit comes on once every row holds a file.
+    ''' </summary>
+    Private Sub pbs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        btnsEDis(False, sender)
+        ofd1.FileName = ""
+        ofd1.Title = "Select the " & lbls(sender.Tag).Text
+        ofd1.Filter = "All Files(*.*)|*.*"
+        If ofd1.ShowDialog() = DialogResult.OK Then tbs(sender.Tag).Text = ofd1.FileName
+        btnsEDis(True, sender)
+
+        Dim allFiles As Boolean = True
+        For Each tbFile As TextBox In tbs
+            If tbFile.Text = "" Then allFiles = False
+        Next
+        If allFiles Then
+            pbSubmit.Enabled = True
+            pbSubmit.Image = My.Resources.Res.Submit
+            pbSubmit.Cursor = Cursors.Hand
+        End If
+    End Sub
+
+
+    Private Sub pbSubmit_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pbSubmit.MouseDown
+        If pbSubmit.Enabled Then pbSubmit.Image = My.Resources.Res.SubmitClick
+    End Sub
+
+
+    Private Sub pbSubmit_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbSubmit.MouseEnter
+        If pbSubmit.Enabled Then pbSubmit.Image = My.Resources.Res.SubmitSwirl
+    End Sub
+
+
+    Private Sub pbSubmit_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbSubmit.MouseLeave
+        If pbSubmit.Enabled Then pbSubmit.Image = My.Resources.Res.Submit
+    End Sub
+
+
+    Private Sub pbSubmit_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pbSubmit.MouseUp
+        If pbSubmit.Enabled Then pbSubmit.Image = My.Resources.Res.Submit
+    End Sub
+
+
+    ''' <summary>
+    ''' Switches the alternative connection on (light green) or off, and fetches the submission
+    ''' information again through it.
+    ''' </summary>
+    Private Sub btnChkAlt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChkAlt.Click
+        If pnlAlt.BackColor = Color.LightGreen Then
+            pnlAlt.ResetBackColor()
+            btnChkAlt.BackgroundImage = My.Resources.Res.cb_empty
+        Else
+            pnlAlt.BackColor = Color.LightGreen
+            btnChkAlt.BackgroundImage = My.Resources.Res.cb_full
+        End If
+        _CheckedFTP = False
+        tcEO_SelectedIndexChanged(Nothing, Nothing)
+    End Sub
+
+
+    ''' <summary>
+    ''' Validates the newest deployed LURITS database, zips it with the attachments into _ZipPath and
+    ''' uploads the zip by FTP on a worker that reports to the status bar.
+    ''' </summary>
+    Private Sub pbSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbSubmit.Click
+        If getLatestLurits() = "" Then
+            MessageBox.Show("No deployed LURITS database was found in " & _LuritsPath & vbNewLine & vbNewLine & "Please deploy the database from SA-SAMS/LURITS first.", "No LURITS Database!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+        For Each tbFile As TextBox In tbs
+            If New FileInfo(tbFile.Text).Length > _maxDoc Then
+                MessageBox.Show(String.Format("{0} is larger than the Maximum allowed {1}MB.", tbFile.Text, CInt(_maxDoc / (1024 * 1024))), "Submission File too Big", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
+            End If
+        Next
+        Dim validated As Boolean = (frmValidate.ShowDialog() = DialogResult.OK)
+        ' A new validation form, with fresh results, is made for the next submission.
+        frmValidate.Dispose()
+        If Not validated Then Exit Sub
+
+        Directory.CreateDirectory(_ZipPath)
+        Dim zipFile As String = _ZipPath & Illigals(Path.GetFileNameWithoutExtension(_LuritsDataLatest)) & ".zip"
+        Using theZip As New Ionic.Zip.ZipFile
+            theZip.AddFile(_LuritsDataLatest, "")
+            For Each tbFile As TextBox In tbs
+                theZip.AddFile(tbFile.Text, "")
+            Next
+            theZip.Save(zipFile)
+        End Using
+
+        Dim bwUpload As New BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
+        AddHandler bwUpload.DoWork, Sub(s As Object, ev As DoWorkEventArgs) ev.Result = New FTP().UploadFileFTP(zipFile, bwUpload, ev)
+        AddHandler bwUpload.ProgressChanged, AddressOf bwEO_ProgressChanged
+        AddHandler bwUpload.RunWorkerCompleted, Sub(s As Object, ev As RunWorkerCompletedEventArgs)
+                                                    If ev.Error Is Nothing AndAlso CBool(ev.Result) Then
+                                                        _UploadedDB = True
+                                                        status("Submission Uploaded...")
+                                                        MessageBox.Show(String.Format("Your {0} {1} submission was uploaded successfully.", _SubYear, _SubName), "Submission Successful", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                                    Else
+                                                        status("Submission Failed...")
+                                                        MessageBox.Show("The submission was not uploaded." & If(ev.Error Is Nothing, "", vbNewLine & vbNewLine & ev.Error.Message), "Submission Failed", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                                    End If
+                                                End Sub
+        bwUpload.RunWorkerAsync()
     End Sub
 
 End Class

@@ -15,9 +15,9 @@ Module modFTP
     Friend _FTPUserALG As String = "ftpuser@10.224.43.10"
     Friend _FTPUser As String = "ftpuser"
     Friend _FTPPass As String = "<FTP_PASSWORD>"
-    Friend _FTPIPInternal As String = "ftp://10.224.43.10"
-    Friend _FTPIPALG As String = "ftp://ftp2.education.example"
-    Friend _FTPIP As String = "ftp://203.0.113.10"
+    Friend _FTPIPInternal As String = My.Settings.FTPIPInternal
+    Friend _FTPIPALG As String = My.Settings.FTPIPALG
+    Friend _FTPIP As String = My.Settings.FTPIP
     Friend _FTPTimeout As Int32 = 60 * 40
     Friend _FTPPassive As Boolean = True
     Friend lbls(0) As Label
@@ -54,6 +54,10 @@ Module modFTP
     Friend _ProxPort As String = ""
     Friend _ProxUser As String = ""
     Friend _ProxPass As String = ""
+    Friend AttLearnerGood As Boolean = False
+    Friend AttEdGood As Boolean = False
+    Friend AttStaffGood As Boolean = False
+    Friend AtALTATEC As Boolean = False
     Friend dsFTP As New DataSet
     Private vSubCols() As String = {"SurveyNum", "SurveyName", "FolderName", "DataYear", "Date", "DateTo"}
     Private vAtcCols() As String = {"ATC", "Attachment", "SurveyNum", "SurveyName", "DataYear"}

@@ -24,12 +24,19 @@ Module modWarehouse
 
     Friend theSchool As String = ""
 
+    Friend IndepSchool As Boolean = False
+    Friend SpecSchool As Boolean = False
+    Friend ECDCenter As Boolean = False
+    Friend endDate As Date = getSubDate()
+    Friend vPwd As String = ""
+    Friend _signed As Boolean = False
+
     Friend Function getVals(ByVal pth As String) As Boolean
         Try
 
             'Fetch Folder info
-            thePath = pth.Substring(0, pth.LastIndexOf("\"))
-            theDB = pth.Substring(pth.LastIndexOf("\") + 1, pth.Length - pth.LastIndexOf("\") - 1)
+            thePath = pth.Substring(0, pth.LastIndexOf(IO.Path.DirectorySeparatorChar))
+            theDB = pth.Substring(pth.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1, pth.Length - pth.LastIndexOf(IO.Path.DirectorySeparatorChar) - 1)
             theSchool = theDB.Substring(0, theDB.IndexOf("4") - 1)
 
             'Fetch Year and Month values from the Registry ----------------------
@@ -90,13 +97,13 @@ Module modWarehouse
         Try
             'Check of E.O Folder exists
 
-            If Not System.IO.Directory.Exists(pth + "\" + eoFolder) Then
+            If Not System.IO.Directory.Exists(pth + IO.Path.DirectorySeparatorChar + eoFolder) Then
                 'Build your Folder
-                System.IO.Directory.CreateDirectory(pth + "\" + eoFolder)
+                System.IO.Directory.CreateDirectory(pth + IO.Path.DirectorySeparatorChar + eoFolder)
 
-                If Not IO.File.Exists(pth + "\" + eoFolder + "\Desktop.ini") Then
+                If Not IO.File.Exists(pth + IO.Path.DirectorySeparatorChar + eoFolder + IO.Path.DirectorySeparatorChar + "Desktop.ini") Then
 
-                    Dim fs As New System.IO.FileStream(pth + "\" + eoFolder + "\Desktop.ini", System.IO.FileMode.Create)
+                    Dim fs As New System.IO.FileStream(pth + IO.Path.DirectorySeparatorChar + eoFolder + IO.Path.DirectorySeparatorChar + "Desktop.ini", System.IO.FileMode.Create)
                     Dim sw As New System.IO.StreamWriter(fs)
 
                     '[.ShellClassInfo]
@@ -166,7 +173,7 @@ Module modWarehouse
 
             eMail.IsBodyHtml = True
 
-            Dim htmlString = IO.File.ReadAllText(System.AppDomain.CurrentDomain.BaseDirectory.ToString & "\AppCode\PortMail.html")
+            Dim htmlString = IO.File.ReadAllText(IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory.ToString, "AppCode", "PortMail.html"))
 
             mBody &= "Thank You! " & "<br /><br />"
             mBody &= "EMIS has received your SA-SAMS Database & it was successfully uploaded to the Provincial Warehouse. " & "<br /><br />"
@@ -188,7 +195,7 @@ Module modWarehouse
             ' SMTP SERVER....
             Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 
-            Dim SmtpServer As Object = New System.Net.Mail.SmtpClient("203.0.113.25")
+            Dim SmtpServer As Object = New System.Net.Mail.SmtpClient(My.Settings.SMTPServer)
             SmtpServer.Port = 587
             SmtpServer.UseDefaultCredentials = False
             SmtpServer.Credentials = New Net.NetworkCredential("emis@province-schools.example", "YOUR_SMTP_PASSWORD")
@@ -231,7 +238,7 @@ As Boolean
                 msg &= vbCr + vbLf & "----------------------------------------------------------------" & vbCr + vbLf & vbCr + vbLf
 
                 ' Create or append to errors.txt in EO folder.
-                Dim fs As New System.IO.FileStream(thePath & "\" & eoFolder & "\" & "Errors.txt", System.IO.FileMode.Append, System.IO.FileAccess.Write, System.IO.FileShare.ReadWrite)
+                Dim fs As New System.IO.FileStream(thePath & IO.Path.DirectorySeparatorChar & eoFolder & IO.Path.DirectorySeparatorChar & "Errors.txt", System.IO.FileMode.Append, System.IO.FileAccess.Write, System.IO.FileShare.ReadWrite)
                 Dim sw As New System.IO.StreamWriter(fs)
                 sw.Write(msg)
                 sw.WriteLine()
@@ -241,6 +248,29 @@ As Boolean
         Catch
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Opens and closes the database at pth. A failure is reported as getInfo reports one (in eMess
+    ''' when AtEMIS, else in a message box) and returns False.
+    ''' </summary>
+    Friend Function testConnection(ByVal pth As String) As Boolean
+        Dim con As New OleDb.OleDbConnection
+        Try
+            con.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & pth & ";Jet OLEDB:Database Password=" & vPwd & ";"
+            con.Open()
+            Return True
+        Catch ex As Exception
+            If AtEMIS Then
+                eMess &= "testConnection - " & ex.Message.ToString & vbNewLine
+            Else
+                MessageBox.Show("Error Number: " & Err.Number.ToString & " testConnection()" & vbNewLine & _
+                "Description: " & Err.Description, "The Err Object", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+            Return False
+        Finally
+            con.Close()
+        End Try
+    End Function
 
     Public Function getSubDate() As DateTime
         Return Now

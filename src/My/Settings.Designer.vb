@@ -54,6 +54,42 @@ Namespace My
                 Return CType(Me("CrossCodesConnectionString"),String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("ftp://127.0.0.1")>  _
+        Public ReadOnly Property FTPIP() As String
+            Get
+                Return CType(Me("FTPIP"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("ftp://localhost")>  _
+        Public ReadOnly Property FTPIPInternal() As String
+            Get
+                Return CType(Me("FTPIPInternal"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("ftp://127.0.0.1:2121")>  _
+        Public ReadOnly Property FTPIPALG() As String
+            Get
+                Return CType(Me("FTPIPALG"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
+        Public ReadOnly Property SMTPServer() As String
+            Get
+                Return CType(Me("SMTPServer"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

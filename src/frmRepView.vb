@@ -1,0 +1,3 @@
+Public Class frmRepView
+
+End Class
