@@ -281,6 +281,7 @@ Namespace Global.CrystalDecisions.Windows.Forms
         Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
             If Visible AndAlso TypeOf ReportSource Is CrystalDecisions.CrystalReports.Engine.ReportDocument Then
                 tbReport.Text = String.Join(vbCrLf, CType(ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).RenderLines())
+                tbReport.Select(0, 0)
             End If
             MyBase.OnVisibleChanged(e)
         End Sub
