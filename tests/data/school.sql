@@ -2,7 +2,7 @@
 -- kind: learner 2 has no birth date, a wrong subject code (999) and no SBA mark for 302; learner 3
 -- has no subjects; educator 2 has no gender; no EMIS officer; class 9A misses its first attendance
 -- week and the educators their second.
-INSERT INTO General_Info VALUES ('441234567', 'Eden Primary', 0, 0, 0, 'eden@school.example', NULL, '0511234567', 'T. Principal', NULL);
+INSERT INTO General_Info VALUES ('441234567', 'Eden Primary', 0, 0, 0, 'eden@school.co.za', NULL, '0511234567', 'T. Principal', NULL);
 INSERT INTO Learner_Info VALUES (1, 'A001', 'Anna', 'Botha', '0801015800081', '2008-01-01', 'F', 10, '2020-01-15'),
   (2, 'A002', 'Ben', 'Dlamini', '0802025800082', NULL, 'M', 10, '2020-01-15'),
   (3, 'A003', 'Cara', 'Nkosi', '0903035800083', '2009-03-03', 'F', 9, '2021-01-15');
