@@ -574,7 +574,7 @@ Partial Public Class frmMain
         If Not validated Then Exit Sub
 
         Directory.CreateDirectory(_ZipPath)
-        Dim zipFile As String = _ZipPath & Illigals(Path.GetFileNameWithoutExtension(_LuritsDataLatest)) & ".zip"
+        Dim zipFile As String = Path.Combine(_ZipPath, Illigals(Path.GetFileNameWithoutExtension(_LuritsDataLatest)) & ".zip")
         Using theZip As New Ionic.Zip.ZipFile
             theZip.AddFile(_LuritsDataLatest, "")
             For Each tbFile As TextBox In tbs

@@ -230,7 +230,7 @@ Module modFTP
                 tYearDV.RowFilter = String.Format("[DataYear] = '{0}' AND [SurveyNum] = {1} AND [SurveyName] = '{2}'", _SubYear, sV, _SubName)
                 .cbSubmission.DataSource = tYearDV
                 If Not sV = 0 Then
-                    .cbSubmission.SelectedValue = sV
+                    .cbSubmission.SelectedValue = CStr(sV)
                 End If
                 _SubID = tYearDV(0)("SurveyNum")
                 _SubFolder = tYearDV(0)("FolderName")

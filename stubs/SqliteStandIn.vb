@@ -29,9 +29,9 @@ Namespace StandIns
                     Dim kv() As String = part.Split(New Char() {"="c}, 2)
                     If kv.Length = 2 AndAlso kv(0).Trim.ToLower = "data source" Then
                         Dim dir As String = CStr(If(AppDomain.CurrentDomain.GetData("DataDirectory"), AppDomain.CurrentDomain.BaseDirectory))
-                        Dim p As String = Regex.Replace(kv(1).Trim, "\|DataDirectory\|", dir.Replace("$", "$$"), RegexOptions.IgnoreCase)
-                        If Path.DirectorySeparatorChar <> "\"c Then p = p.Replace("\", Path.DirectorySeparatorChar)
-                        Return p
+                        Dim token As Match = Regex.Match(kv(1).Trim, "^\|DataDirectory\|\\?", RegexOptions.IgnoreCase)
+                        If token.Success Then Return Path.Combine(dir, kv(1).Trim.Substring(token.Length))
+                        Return kv(1).Trim
                     End If
                 Next
                 Return ""

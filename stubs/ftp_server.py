@@ -7,7 +7,7 @@ start it writes the submission schedule ATCWR.txt with this year's dates and the
 and makes the Data<year>/<folder> upload folders. Uploads are allowed.
 Usage: /usr/bin/python3 stubs/ftp_server.py [FOLDER]
 """
-import datetime, os, re, sys, threading
+import datetime, multiprocessing, os, re, sys
 from pyftpdlib.authorizers import DummyAuthorizer
 from pyftpdlib.handlers import FTPHandler
 from pyftpdlib.servers import FTPServer
@@ -28,10 +28,28 @@ lines += [f"{code},True,True,True,{y}-01-01,{y + 1}-01-01" for code in ("NS", "N
 with open(os.path.join(root, "ATCWR.txt"), "w", newline="\r\n") as f:
     f.write("\n".join(lines) + "\n")
 
+
+
+class Handler(FTPHandler):
+    """Answers SIZE in either transfer type, as the department's server does."""
+
+    def ftp_SIZE(self, path):
+        kept, self._current_type = self._current_type, "i"
+        try:
+            return FTPHandler.ftp_SIZE(self, path)
+        finally:
+            self._current_type = kept
+
+
 authorizer = DummyAuthorizer()
 for user in ("ftpuser", "ftpuser@10.224.43.10"):
     authorizer.add_user(user, "<FTP_PASSWORD>", root, perm="elradfmw")
-FTPHandler.authorizer = authorizer
-servers = [FTPServer(("127.0.0.1", port), FTPHandler) for port in (21, 2121)]
-threading.Thread(target=servers[1].serve_forever, daemon=True).start()
-servers[0].serve_forever()
+Handler.authorizer = authorizer
+
+
+def serve(port):
+    FTPServer(("127.0.0.1", port), Handler).serve_forever()
+
+
+multiprocessing.Process(target=serve, args=(2121,), daemon=True).start()
+serve(21)

@@ -7,8 +7,8 @@ Imports ErrorsAndSubmissions
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs each test on a thread of its own with a WinForms context, so it gets fresh default forms,
-''' and reaches the program's private handlers as its controls would.
+''' Runs the tests on one UI thread with a WinForms context, and reaches the program's private
+''' handlers as its controls would.
 ''' </summary>
 Friend Module Ui
     Friend ReadOnly Repo As String = FindRepo()
@@ -22,27 +22,44 @@ Friend Module Ui
         Return dir
     End Function
 
-    Friend Sub Run(ByVal body As Action)
-        Dim failure As Exception = Nothing
+    Private ReadOnly work As New Concurrent.BlockingCollection(Of Action)
+    Private ReadOnly uiThread As Thread = StartUiThread()
+
+    ''' <summary>One UI thread for all tests: WinForms on Mono posts to the thread that made its first context.</summary>
+    Private Function StartUiThread() As Thread
         Dim t As New Thread(Sub()
                                 SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-                                Try
-                                    body()
-                                Catch ex As Exception
-                                    failure = ex
-                                Finally
-                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        f.Dispose()
-                                    Next
-                                End Try
-                            End Sub)
+                                For Each item As Action In work.GetConsumingEnumerable()
+                                    item()
+                                Next
+                            End Sub) With {.IsBackground = True}
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
-        t.Join()
+        Return t
+    End Function
+
+    ''' <summary>Runs body on the UI thread; the forms it leaves open are disposed, so the next test gets new ones.</summary>
+    Friend Sub Run(ByVal body As Action)
+        Dim failure As Exception = Nothing
+        Using finished As New ManualResetEventSlim
+            work.Add(Sub()
+                         Try
+                             body()
+                         Catch ex As Exception
+                             failure = ex
+                         Finally
+                             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                 f.Dispose()
+                             Next
+                             finished.Set()
+                         End Try
+                     End Sub)
+            finished.Wait()
+        End Using
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
-    ''' <summary>This thread's default main form, as the program's modules see it.</summary>
+    ''' <summary>The UI thread's default main form, as the program's modules see it.</summary>
     Friend Function Main() As frmMain
         Return Global.ErrorsAndSubmissions.My.MyProject.Forms.frmMain
     End Function

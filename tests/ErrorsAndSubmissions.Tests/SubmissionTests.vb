@@ -1,0 +1,81 @@
+Imports ErrorsAndSubmissions
+
+Public Class SubmissionTests
+
+    ''' <summary>A deployed LURITS database, the only one under C:\ExportData\LuritsData\ (a literal folder name here).</summary>
+    Private Shared Function Deploy(ByVal more As String) As String
+        If Directory.Exists(modFTP._LuritsPath) Then Directory.Delete(modFTP._LuritsPath, True)
+        Return Ui.MakeSchool(Path.Combine(modFTP._LuritsPath, "441234567_" & Now.ToString("yyyyMMdd"), "441234567.mdb"), more)
+    End Function
+
+    ''' <summary>Opens the submission tab, waits for the schedule and fills each attachment row with a file.</summary>
+    Private Shared Function OpenTab() As frmMain
+        ' the module's state as the program starts
+        modFTP._FileChanged = CDate("1999/01/01")
+        modFTP.lbls = New Label(0) {}
+        modFTP.tbs = New TextBox(0) {}
+        modFTP.pbs = New PictureBox(0) {}
+        Dim f = Ui.Main()
+        f.Show()
+        f.tcEO.SelectedTab = f.tpODS
+        Ui.WaitFor(Function() Not f.bwEO.IsBusy AndAlso f.gbSubInfo.Enabled)
+        Dim dir As String = Ui.TempDir("attachments")
+        For i As Integer = 0 To modFTP.tbs.Length - 1
+            modFTP.tbs(i).Text = Path.Combine(dir, i & ".pdf")
+            File.WriteAllText(modFTP.tbs(i).Text, "attachment " & i)
+        Next
+        Using d As New Dialogs(Function(dialog, message) DialogResult.Cancel)
+            Ui.Invoke(f, "pbs_Click", modFTP.pbs(0), EventArgs.Empty)
+        End Using
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub SubmitValidatesZipsAndUploadsTheLuritsDatabase()
+        Deploy("INSERT INTO Learner_Subjects VALUES (3, '101', 'English Home Language'), (3, '301', 'Mathematics');" &
+               "INSERT INTO Learner_Attendance SELECT 2, Min(WeekID) FROM Learner_Attendance;" &
+               "INSERT INTO Educator_Attendance SELECT 1, WeekID FROM Learner_Attendance WHERE ClassID = 1 AND WeekID NOT IN (SELECT WeekID FROM Educator_Attendance)")
+        Dim upload As String = Path.Combine(Ui.StandIns, "ftp", "Data" & Now.Year, If(Now.Month < 7, "AnnualSurvey", "SnapSurvey"), "441234567.zip")
+        If File.Exists(upload) Then File.Delete(upload)
+        Ui.Run(Sub()
+                   Dim f = OpenTab()
+                   Assert.Equal(CStr(Now.Year), f.cbYear.Text)
+                   Assert.Equal(If(Now.Month < 7, "Annual Survey", "Snap Survey"), f.cbSubmission.Text)
+                   Assert.Equal({"Principal Declaration", If(Now.Month < 7, "Staff Establishment", "Class Timetable")}, modFTP.lbls.Select(Function(l) l.Text).ToArray())
+                   Assert.True(f.pbSubmit.Enabled)
+                   Using d As New Dialogs(Function(dialog, message) If(TypeOf dialog Is frmValidate AndAlso Not CType(dialog, frmValidate).pbOK.Enabled, DialogResult.None, DialogResult.OK))
+                       Ui.Invoke(f, "pbSubmit_Click", f.pbSubmit, EventArgs.Empty)
+                       Ui.WaitFor(Function() d.Seen.Count > 0)
+                       Assert.StartsWith("Submission Successful", d.Seen.Single())
+                   End Using
+                   Assert.True(modFTP._UploadedDB)
+               End Sub)
+        Assert.Equal(New FileInfo(upload).Length, modFTP._ZipSize)
+    End Sub
+
+    <Fact>
+    Public Sub ValidationFailsALearnerWithoutSubjectsAndMissingPromotions()
+        Deploy("UPDATE Promotions SET YearPromoted = YearPromoted - 1")
+        Ui.Run(Sub()
+                   Dim f = OpenTab()
+                   Dim log As String = ""
+                   Using d As New Dialogs(Function(dialog, message)
+                                              If TypeOf dialog Is frmValidate AndAlso dialog.Text = "Validation Failed" Then
+                                                  log = CType(dialog, frmValidate).rtbInfo.Text
+                                                  Return DialogResult.Abort
+                                              End If
+                                              Return If(TypeOf dialog Is frmValidate, DialogResult.None, DialogResult.OK)
+                                          End Function)
+                       Ui.Invoke(f, "pbSubmit_Click", f.pbSubmit, EventArgs.Empty)
+                   End Using
+                   Assert.Contains("No Subjects: Failed!", log)
+                   Assert.Contains("No Maths: Failed!", log)
+                   Assert.Contains("Multi Maths: Successful!", log)
+                   Assert.Contains("Learner Attendance: Failed!", log)
+                   Assert.Contains("Staff Attendance: Successful!", log)
+                   Assert.Contains("Learner Promotions: Failed - Not Done!", log)
+                   Assert.Contains(" 3. Process the Learner Promotions", log)
+                   Assert.False(modFTP._UploadedDB)
+               End Sub)
+    End Sub
+End Class
