@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports ErrorsAndSubmissions
 
 Public Class SubmissionTests
@@ -76,6 +77,53 @@ Public Class SubmissionTests
                    Assert.Contains("Learner Promotions: Failed - Not Done!", log)
                    Assert.Contains(" 3. Process the Learner Promotions", log)
                    Assert.False(modFTP._UploadedDB)
+               End Sub)
+    End Sub
+    <Fact>
+    Public Sub ScheduleSplitsSubmissionsFromRequirementsAndStopsForANewerVersion()
+        Dim y As Integer = Now.Year
+        Dim schedule As String = modFTP.subFileFolder & modFTP.subFile
+        Dim rows As String = "SurveyNum,SurveyName,FolderName,DataYear,Date,DateTo,ATC,Attachment" & vbCrLf &
+            String.Format("1,Past Survey,Past,{0},{0}-01-01,{0}-01-02,1,Form A", y) & vbCrLf &
+            String.Format("2,Open Survey,Open,{0},{1:yyyy-MM-dd},{2:yyyy-MM-dd},1,Form B", y, Now.Date, Now.Date.AddDays(1)) & vbCr &
+            String.Format("2,Open Survey,Open,{0},{1:yyyy-MM-dd},{2:yyyy-MM-dd},2,Form C", y, Now.Date, Now.Date.AddDays(1)) & vbCrLf & vbCrLf
+        Directory.CreateDirectory(modFTP.subFileFolder)
+        Ui.Run(Sub()
+                   Using d As New Dialogs(Function(dialog, message) DialogResult.No)
+                       File.WriteAllText(schedule, rows & "-=3.1.0=-" & vbCrLf & "<!~PCode,Indep~!>" & vbCrLf & "NS,True" & vbCrLf & "LP,False")
+                       Dim attachments As DataView = modFTP.prepareSubmissionInfo()
+                       Assert.Equal({"Form B", "Form C"}, attachments.Cast(Of DataRowView).Select(Function(r) CStr(r("Attachment"))).ToArray())
+                       Assert.Equal("Open", modFTP._SubFolder)
+                       Assert.Equal(3, modFTP.dsFTP.Tables("dtSubInfo").Rows.Count)
+                       Assert.Equal("LP", modFTP.dsFTP.Tables("dtSubReq").Rows(1)("PCode"))
+
+                       ' no window holds today
+                       modFTP.dsFTP.Tables("dtSubInfo").Rows.RemoveAt(2)
+                       modFTP.dsFTP.Tables("dtSubInfo").Rows.RemoveAt(1)
+                       Assert.False(modFTP.loadSubmissions())
+                       Assert.True(d.Saw("Unable to get Submission Years!"))
+
+                       File.WriteAllText(schedule, rows & "-=9.0.0=-" & vbCrLf & "<!~PCode,Indep~!>" & vbCrLf & "NS,True")
+                       Assert.Null(modFTP.prepareSubmissionInfo())
+                       Assert.True(d.Saw("Update Required v9.0.0 or later"))
+                       Assert.Equal(0, modFTP.dsFTP.Tables.Count)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AlternativeConnectionFetchesThroughTheAlgServer()
+        Ui.Run(Sub()
+                   Dim f = OpenTab()
+                   Assert.True(f.pnlAlt.Visible)
+                   Ui.Invoke(f, "btnChkAlt_Click", f.btnChkAlt, EventArgs.Empty)
+                   Ui.WaitFor(Function() Not f.bwEO.IsBusy)
+                   Assert.Equal(Color.LightGreen, f.pnlAlt.BackColor)
+                   Assert.Equal("ftp://127.0.0.1:2121", modFTP.host)
+                   Assert.Equal(modFTP._FTPUserALG, modFTP.username)
+                   Ui.Invoke(f, "btnChkAlt_Click", f.btnChkAlt, EventArgs.Empty)
+                   Ui.WaitFor(Function() Not f.bwEO.IsBusy)
+                   Assert.Equal("ftp://127.0.0.1", modFTP.host)
                End Sub)
     End Sub
 End Class
