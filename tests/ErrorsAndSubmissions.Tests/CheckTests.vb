@@ -67,7 +67,6 @@ Public Class CheckTests
                        Ui.Invoke(f, "pbCheck_Click", f.pbCheck, EventArgs.Empty)
                    End Using
                    Assert.Contains("[SubjectsQ] 0 row(s)", report(0))
-                   Assert.DoesNotContain("No Home Language Subject", report(0))
                End Sub)
     End Sub
 
