@@ -25,4 +25,21 @@ Public Class HelpTests
                    Assert.Equal("Ready...", f.lblTSS.Text)
                End Sub)
     End Sub
+    <Fact>
+    Public Sub SubmissionGuideOpensItsAddressWithXdgOpen()
+        ' an xdg-open that notes what it was asked to open
+        Dim bin As String = Ui.TempDir("xdg")
+        Dim noted As String = Path.Combine(bin, "opened.txt")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" > """ & noted & """" & vbLf)
+        Shell("chmod +x " & Path.Combine(bin, "xdg-open"), AppWinStyle.Hide, True)
+        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & searchPath)
+        Try
+            Ui.Run(Sub() Ui.Invoke(Ui.Main(), "OnlineSubmissionToolStripMenuItem_Click", Nothing, EventArgs.Empty))
+            Ui.WaitFor(Function() File.Exists(noted))
+            Assert.Equal("http://www.portal.example/Documents/Statistical%20Information/EOS_Guide.pdf", File.ReadAllText(noted).Trim())
+        Finally
+            Environment.SetEnvironmentVariable("PATH", searchPath)
+        End Try
+    End Sub
 End Class
