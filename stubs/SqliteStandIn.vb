@@ -82,7 +82,6 @@ Namespace StandIns
 
     ''' <summary>The command: translates its SQL for SQLite and runs it on the connection.</summary>
     Public MustInherit Class SqliteStandInCommand
-        Implements IDisposable
 
         Public Property CommandText As String = ""
         Public Property CommandType As CommandType = CommandType.Text
@@ -122,13 +121,9 @@ Namespace StandIns
         Public Function ExecuteNonQuery() As Integer
             Return Run(Function(c) c.ExecuteNonQuery())
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     Public MustInherit Class SqliteStandInDataAdapter
-        Implements IDisposable
 
         Friend MustOverride ReadOnly Property BaseSelectCommand As SqliteStandInCommand
 
@@ -139,9 +134,6 @@ Namespace StandIns
                                              End Using
                                          End Function)
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     ''' <summary>Jet's Instr(start, text, part): the 1-based place of part in text from start, else 0.</summary>
