@@ -1,7 +1,8 @@
 ' STAND-IN for SQL Server (the department's DESTATSData and SEWData databases): SqlConnection,
 ' SqlCommand and SqlDataAdapter over SQLite files (see SqliteStandIn.vb), named in App.config's
-' connection strings. N'...' and string + are rewritten as SQLite reads them; @name binds by name.
-' A stored procedure or a linked-server name cannot run here and fails, as the callers expect.
+' connection strings. N'...', string +, a linked server's four-part name and YEAR({ fn NOW() }) are
+' rewritten as SQLite reads them; @name binds by name. A stored procedure runs the SQL that the file
+' keeps under its name (see SqliteStandIn.vb).
 Imports System.Text.RegularExpressions
 Imports ErrorsAndSubmissions.StandIns
 
@@ -41,8 +42,15 @@ Namespace Global.System.Data.SqlClient
         End Property
 
         Protected Overrides Function Translate(ByVal sql As String) As String
-            ' Outside string literals: N'x' becomes 'x' and + joins strings (||).
-            Return Regex.Replace(sql, "N?'[^']*'|\+", Function(m) If(m.Value = "+", "||", m.Value.TrimStart("N"c)))
+            ' Outside string literals: N'x' becomes 'x', + joins strings (||), server.db.dbo.table is that
+            ' table in the same file, and YEAR({ fn NOW() }) is this year.
+            Return Regex.Replace(sql, "N?'[^']*'|\+|\b\w+\.\w+\.dbo\.(\w+)|YEAR\(\{\s*fn\s+NOW\(\)\s*\}\)",
+                                 Function(m)
+                                     If m.Value = "+" Then Return "||"
+                                     If m.Groups(1).Success Then Return m.Groups(1).Value
+                                     If m.Value.StartsWith("YEAR") Then Return "CAST(strftime('%Y', 'now', 'localtime') AS INTEGER)"
+                                     Return m.Value.TrimStart("N"c)
+                                 End Function)
         End Function
     End Class
 

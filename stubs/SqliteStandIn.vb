@@ -91,14 +91,24 @@ Namespace StandIns
         Protected MustOverride ReadOnly Property Positional As Boolean
         Protected MustOverride Function Translate(ByVal sql As String) As String
 
-        ''' <summary>Runs work on an open SQLite command; a closed connection is opened and closed around it.</summary>
+        ''' <summary>
+        ''' Runs work on an open SQLite command; a closed connection is opened and closed around it. A stored
+        ''' procedure runs the SQL that the database keeps under its name in its Procedures table.
+        ''' </summary>
         Friend Function Run(Of T)(ByVal work As Func(Of SqliteCommand, T)) As T
-            If CommandType <> CommandType.Text Then Throw New NotSupportedException("The stand-in runs no stored procedure: " & CommandText)
             Dim conn As SqliteStandInConnection = BaseConnection
             Dim opened As Boolean = conn.State = ConnectionState.Closed
             If opened Then conn.Open()
             Try
-                Using cmd As New SqliteCommand(Translate(CommandText), conn.Inner)
+                Dim sql As String = CommandText
+                If CommandType = CommandType.StoredProcedure Then
+                    Using find As New SqliteCommand("SELECT Body FROM Procedures WHERE Name = @name", conn.Inner)
+                        find.Parameters.AddWithValue("@name", CommandText)
+                        sql = CStr(find.ExecuteScalar())
+                    End Using
+                    If sql Is Nothing Then Throw New InvalidOperationException("Could not find stored procedure '" & CommandText & "'.")
+                End If
+                Using cmd As New SqliteCommand(Translate(sql), conn.Inner)
                     For Each p As SqliteStandInParameter In Parameters
                         Dim v As Object = If(p.Value, DBNull.Value)
                         If Positional Then

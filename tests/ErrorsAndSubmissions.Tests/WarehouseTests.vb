@@ -5,9 +5,10 @@ Imports ErrorsAndSubmissions
 
 Public Class WarehouseTests
 
-    ''' <summary>The warehouse, the import period in the registry and the portal's latest patch.</summary>
+    ''' <summary>The warehouse, SEWData, the import period in the registry and the portal's latest patch.</summary>
     Private Shared Sub PrepareWarehouse()
         Ui.MakeDb(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DESTATSData.db"), "stubs/warehouse.sql", "tests/data/warehouse.sql")
+        Ui.MakeDb(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEWData.db"), "stubs/sew.sql", "tests/data/sew.sql")
         Using key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\VB and VBA Program Settings\EMISWarehouse\ErrorsOmissions")
             key.SetValue("Year", "2026")
             key.SetValue("Month", "12")
@@ -16,7 +17,9 @@ Public Class WarehouseTests
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:8080")
     End Sub
 
-    Private Shared Sub RunWarehouseCheck(ByVal database As String)
+    ''' <summary>Runs the warehouse check on database; returns the mails that the stand-in received meanwhile.</summary>
+    Private Shared Function RunWarehouseCheck(ByVal database As String) As String()
+        Dim before() As String = Directory.GetFiles(Path.Combine(Ui.StandIns, "mail"))
         Ui.Run(Sub()
                    Dim f = Ui.Main()
                    modWarehouse.AtEMIS = True
@@ -28,14 +31,14 @@ Public Class WarehouseTests
                    End Try
                    Assert.True(f.IsDisposed)
                End Sub)
-    End Sub
+        Return Directory.GetFiles(Path.Combine(Ui.StandIns, "mail")).Except(before).Select(Function(m) File.ReadAllText(m)).ToArray()
+    End Function
 
     <Fact>
     Public Sub WarehouseCheckWritesThePdfMailsItAndZipsTheDatabase()
         PrepareWarehouse()
         Dim dir As String = Ui.TempDir("warehouse")
-        Dim started As Date = Now
-        RunWarehouseCheck(Ui.MakeSchool(Path.Combine(dir, "Eden Primary 441234567.mdb")))
+        Dim mail As String = RunWarehouseCheck(Ui.MakeSchool(Path.Combine(dir, "Eden Primary 441234567.mdb"))).Single()
 
         Dim pdf As String = Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(Path.Combine(dir, "OmissionReports", "Eden Primary 441234567.pdf")))
         Assert.StartsWith("%PDF-1.4", pdf)
@@ -51,17 +54,27 @@ Public Class WarehouseTests
         Assert.True(File.Exists(Path.Combine(dir, "Eden Primary 441234567.zip")))
         Assert.False(File.Exists(Path.Combine(dir, "OmissionReports", "Errors.txt")))
 
-        Dim mail As String = Directory.GetFiles(Path.Combine(Ui.StandIns, "mail")).Where(Function(m) File.GetLastWriteTime(m) >= started.AddSeconds(-1)).Select(Function(m) File.ReadAllText(m)).Single()
         Assert.Contains("Subject: SAMS Submission - 2026 December", mail)
-        Assert.Contains("eden@school.co.za", mail)
+        Assert.Contains("To: ""Eden Primary"" <eden@school.co.za>", mail)
+        Assert.Contains("Cc: trainer@district.co.za, cm@district.co.za", mail)
         Assert.Contains("Eden Primary 441234567.pdf", mail)
+    End Sub
+
+    <Fact>
+    Public Sub WarehouseCheckMailsTheTrainerAndCircuitManagerWhenTheSchoolHasNoValidMail()
+        PrepareWarehouse()
+        Dim dir As String = Ui.TempDir("warehouse-trainer")
+        Dim mail As String = RunWarehouseCheck(Ui.MakeSchool(Path.Combine(dir, "Eden Primary 441234567.mdb"), "UPDATE General_Info SET EMail = 'not an address'")).Single()
+        Assert.Contains("To: trainer@district.co.za, cm@district.co.za", mail)
+        Assert.False(File.Exists(Path.Combine(dir, "OmissionReports", "Errors.txt")))
     End Sub
 
     <Fact>
     Public Sub WarehouseCheckLogsWhyNoMailWentOut()
         PrepareWarehouse()
         Dim dir As String = Ui.TempDir("warehouse-nomail")
-        RunWarehouseCheck(Ui.MakeSchool(Path.Combine(dir, "Eden Primary 441234567.mdb"), "UPDATE General_Info SET EMail = 'not an address'"))
+        ' a school with neither a valid mail nor a trainer or circuit manager
+        RunWarehouseCheck(Ui.MakeSchool(Path.Combine(dir, "Eden Primary 441234567.mdb"), "UPDATE General_Info SET EMail = 'not an address', EmisCode = '440000000'"))
         Assert.True(File.Exists(Path.Combine(dir, "OmissionReports", "Eden Primary 441234567.pdf")))
         Assert.Contains("No Valid E-Mail Found!", File.ReadAllText(Path.Combine(dir, "OmissionReports", "Errors.txt")))
     End Sub
