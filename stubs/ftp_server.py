@@ -7,7 +7,7 @@ start it writes the submission schedule ATCWR.txt with this year's dates and the
 and makes the Data<year>/<folder> upload folders. Uploads are allowed.
 Usage: /usr/bin/python3 stubs/ftp_server.py [FOLDER]
 """
-import datetime, multiprocessing, os, re, sys
+import datetime, os, re, sys
 from pyftpdlib.authorizers import DummyAuthorizer
 from pyftpdlib.handlers import FTPHandler
 from pyftpdlib.servers import FTPServer
@@ -46,10 +46,6 @@ for user in ("ftpuser", "ftpuser@10.224.43.10"):
     authorizer.add_user(user, "<FTP_PASSWORD>", root, perm="elradfmw")
 Handler.authorizer = authorizer
 
-
-def serve(port):
-    FTPServer(("127.0.0.1", port), Handler).serve_forever()
-
-
-multiprocessing.Process(target=serve, args=(2121,), daemon=True).start()
-serve(21)
+# both ports in one process and one loop, so that start-standins.sh ends both by its recorded id
+FTPServer(("127.0.0.1", 2121), Handler)
+FTPServer(("127.0.0.1", 21), Handler).serve_forever()
