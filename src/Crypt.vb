@@ -23,7 +23,7 @@ Public Module Crypt
 
             ' Convert the original text to a byte array
             ldtbInputArray = _
-                 UTF8Encoding.ASCII.GetBytes(iVal)
+                 UTF8Encoding.UTF8.GetBytes(iVal)
 
             ' Retrieve Hasing Value
             ldbytKey = lhashMD5.ComputeHash(UTF8Encoding.ASCII.GetBytes(lscryptoKey))
@@ -77,7 +77,7 @@ Public Module Crypt
             ldesPro.Key = lmhaMnd5.ComputeHash(UTF8Encoding.ASCII.GetBytes(lscryptoKey))
             ldesPro.IV = lbtVector
 
-            DC = UTF8Encoding.ASCII.GetString(ldesPro.CreateDecryptor().TransformFinalBlock(ldbyt, 0, ldbyt.Length))
+            DC = UTF8Encoding.UTF8.GetString(ldesPro.CreateDecryptor().TransformFinalBlock(ldbyt, 0, ldbyt.Length))
 
         Catch loEx As Exception
 

@@ -67,7 +67,7 @@ Public Class FTP
             If MessageBox.Show("Make Sure you're Internet Connection is set up" & vbCrLf & vbCrLf & ex.Message.ToString, "Error Retrieving IP Info!", _
                             MessageBoxButtons.RetryCancel, MessageBoxIcon.Error) = Windows.Forms.DialogResult.Retry Then
                 bw.ReportProgress(0, "Retrying: Checking IP Settings...")
-                Return GetFTPSettings(bw, e)
+                Return GetFTPSettings(bw, e, useAlt)
             Else
                 _CheckedFTP = False
                 bw.ReportProgress(1, "Unable to get IP Settings...")
@@ -137,6 +137,8 @@ Public Class FTP
             Return True
 
         Catch ex As Exception
+            ' The retries below open the local file again, so this one lets it go first.
+            If outputStream IsNot Nothing Then outputStream.Close()
             If (ex.Message.ToLower.Contains("passive mode") And _FTPPassive) Then
                 bw.ReportProgress(0, "Retrying: Getting Submission Information Non Passive Mode...")
                 _FTPPassive = False
@@ -277,6 +279,7 @@ Public Class FTP
         Finally
 
             Try
+                fs.Close()
                 reqFTP.Abort()
             Catch
             End Try

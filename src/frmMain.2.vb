@@ -54,6 +54,7 @@ Partial Public Class frmMain
             ' If the key exists but has no "Database" value, the text box ends up empty instead of
             ' showing the prompt.
             tbDB.Text = CType(rk.GetValue("Database"), String)
+            rk.Close()
         Else
             tbDB.Text = "Please Select the SA-SAMS Database"
         End If

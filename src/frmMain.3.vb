@@ -26,7 +26,7 @@ Partial Public Class frmMain
         status("Ready...", 0, False)
         'file part is under here
         ofd1.FileName = "Select SA-SAMS Database"
-        ofd1.InitialDirectory = Application.ExecutablePath
+        ofd1.InitialDirectory = Application.StartupPath
         ofd1.Title = "Select the SAMS Database"
         ofd1.DefaultExt = "mdb"
         ofd1.Filter = "Database Files (*.mdb)|*.mdb|All Files(*.*)|*.*"

@@ -172,7 +172,7 @@ Partial Public Class frmMain
                                                     ' Rows.Add is positional, so the values must follow
                                                     ' the column order of DuplicatesSchool, which dtDL
                                                     ' inherits through Clone.
-                                                    dtDL.Rows.Add(thRows("AccessionNo"), thRows("FName"), thRows("SName"), thRows("IDNo"), thRows("RegDate"), thRows("Grade"), thRows("EmisCode"), otRow("OSchoolName"), otRow("OTel"), otRow("OFName"), otRow("OSName"), otRow("OIDNo"), otRow("ORegDate"), otRow("OImportYear"), otRow("OImportMonth"))
+                                                    dtDL.Rows.Add(thRows("AccessionNo"), thRows("FName"), thRows("SName"), thRows("IDNo"), thRows("RegDate"), thRows("Grade"), thRows("EmisCode"), otRow("OSchoolName"), otRow("OTel"), otRow("OFName"), otRow("OSName"), otRow("OIDNo"), otRow("ORegDate"), otRow("OImportYear"), otRow("OImportMonth"), otRow("OImportDate"))
                                                 ElseIf isChanged = True Then
                                                     Exit For
                                                 End If

@@ -144,6 +144,8 @@ Partial Public Class frmMain
 
                 End Try
                 MessageBox.Show("Error Number: " & Err.Number.ToString & " checkAttendance()" & vbCrLf & "Description: " & Err.Description, "The Err Object", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Else
+                eMess &= "checkAttendance - " & ex.Message & vbNewLine
             End If
         Finally
             If conn.State <> ConnectionState.Closed Then conn.Close()
@@ -351,6 +353,8 @@ Partial Public Class frmMain
             getDuplicates = dt.Rows.Count
 
         Catch ex As Exception
+            ' The check goes on without the duplicates, and the school's log says why.
+            WriteErrorLog("getDuplicates - " & ex.Message)
             getDuplicates = 0
         Finally
             Try

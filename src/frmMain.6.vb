@@ -83,9 +83,9 @@ Partial Public Class frmMain
                 If vArr.GetUpperBound(0) = 2 Then
                     If CInt(vArr(0)) > My.Application.Info.Version.Major Then
                         NewerVersion = True
-                    ElseIf CInt(vArr(1)) > My.Application.Info.Version.Minor Then
+                    ElseIf CInt(vArr(0)) = My.Application.Info.Version.Major And CInt(vArr(1)) > My.Application.Info.Version.Minor Then
                         NewerVersion = True
-                    ElseIf CInt(vArr(2)) > My.Application.Info.Version.Build Then
+                    ElseIf CInt(vArr(0)) = My.Application.Info.Version.Major And CInt(vArr(1)) = My.Application.Info.Version.Minor And CInt(vArr(2)) > My.Application.Info.Version.Build Then
                         NewerVersion = True
                     End If
                 End If
@@ -196,7 +196,7 @@ Partial Public Class frmMain
                                                 ' ExecuteNonQuery returns the number of affected
                                                 ' rows. The label shows the first 7 characters of
                                                 ' the statement with line breaks removed.
-                                                Ret &= String.Format("[{0}] Rows Affected by the [{1}] Query", cmd.ExecuteNonQuery(), Qry.Replace(vbNewLine, "").Substring(0, 7).ToUpper) & vbNewLine
+                                                Ret &= String.Format("[{0}] Rows Affected by the [{1}] Query", cmd.ExecuteNonQuery(), Mid(Qry.Replace(vbNewLine, ""), 1, 7).ToUpper) & vbNewLine
                                             End If
                                             ' The start is the marker index plus 3, and the length
                                             ' is whatever follows it. With a length of 20 and the
@@ -207,7 +207,7 @@ Partial Public Class frmMain
                                         ' all, runs as the final statement.
                                         If Deco.Length >= 7 Then
                                             cmd.CommandText = Deco
-                                            Ret &= String.Format("[{0}] Rows Affected by the [{1}] Query", cmd.ExecuteNonQuery(), Deco.Replace(vbNewLine, "").Substring(0, 7).ToUpper)
+                                            Ret &= String.Format("[{0}] Rows Affected by the [{1}] Query", cmd.ExecuteNonQuery(), Mid(Deco.Replace(vbNewLine, ""), 1, 7).ToUpper)
                                         End If
                                         MessageBox.Show(Ret, "Complete", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                                     Else

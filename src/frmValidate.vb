@@ -75,6 +75,8 @@ Public Class frmValidate
             tmrStart.Stop()
             tmrStart.Enabled = False
             _UploadedDB = False
+            ' A run on the same form starts again from no results.
+            checkedSelects = False : checkedAtt = False : allGood = True : allShit = False : isEmailValid = True
             bwZerk.RunWorkerAsync()
         End If
     End Sub
@@ -139,30 +141,33 @@ Public Class frmValidate
                                 ' (independent, special, ECD) is switched off in that row, and
                                 ' today falls between SDate and EDate inclusive. Any other row is
                                 ' logged as skipped and removed, so the later loop never sees it.
-                                If ((((IndepSchool And dsFTP.Tables("dtSubReq").Rows(i).Item("Indep") = False) Or (SpecSchool And dsFTP.Tables("dtSubReq").Rows(i).Item("Spec") = False) Or (ECDCenter And dsFTP.Tables("dtSubReq").Rows(i).Item("ECD") = False)) = False) And (Date.Now >= dsFTP.Tables("dtSubReq").Rows(i).Item("SDate") And Date.Now <= dsFTP.Tables("dtSubReq").Rows(i).Item("EDate"))) Then
-                                    Select Case dsFTP.Tables("dtSubReq").Rows(i).Item("PCode")
-                                        Case "NS"
-                                            pbNS.Image = My.Resources.Res.okYellow
-                                            lblNS.ForeColor = Color.Black
-                                        Case "NM"
-                                            pbNM.Image = My.Resources.Res.okYellow
-                                            lblNM.ForeColor = Color.Black
-                                        Case "MM"
-                                            pbMM.Image = My.Resources.Res.okYellow
-                                            lblMM.ForeColor = Color.Black
-                                        Case "LAT"
-                                            pbLAT.Image = My.Resources.Res.okYellow
-                                            lblLAT.ForeColor = Color.Black
-                                        Case "EAT"
-                                            pbEAT.Image = My.Resources.Res.okYellow
-                                            lblEAT.ForeColor = Color.Black
-                                        Case "SAT"
-                                            pbSAT.Image = My.Resources.Res.okYellow
-                                            lblSAT.ForeColor = Color.Black
-                                        Case "LP"
-                                            pbLP.Image = My.Resources.Res.okYellow
-                                            lblLP.ForeColor = Color.Black
-                                    End Select
+                                If ((((IndepSchool And dsFTP.Tables("dtSubReq").Rows(i).Item("Indep") = False) Or (SpecSchool And dsFTP.Tables("dtSubReq").Rows(i).Item("Spec") = False) Or (ECDCenter And dsFTP.Tables("dtSubReq").Rows(i).Item("ECD") = False)) = False) And (Date.Today >= dsFTP.Tables("dtSubReq").Rows(i).Item("SDate") And Date.Today <= dsFTP.Tables("dtSubReq").Rows(i).Item("EDate"))) Then
+                                    ' The marks are controls of the form, so they change on its own thread.
+                                    Invoke(Sub()
+                                        Select Case dsFTP.Tables("dtSubReq").Rows(i).Item("PCode")
+                                            Case "NS"
+                                                pbNS.Image = My.Resources.Res.okYellow
+                                                lblNS.ForeColor = Color.Black
+                                            Case "NM"
+                                                pbNM.Image = My.Resources.Res.okYellow
+                                                lblNM.ForeColor = Color.Black
+                                            Case "MM"
+                                                pbMM.Image = My.Resources.Res.okYellow
+                                                lblMM.ForeColor = Color.Black
+                                            Case "LAT"
+                                                pbLAT.Image = My.Resources.Res.okYellow
+                                                lblLAT.ForeColor = Color.Black
+                                            Case "EAT"
+                                                pbEAT.Image = My.Resources.Res.okYellow
+                                                lblEAT.ForeColor = Color.Black
+                                            Case "SAT"
+                                                pbSAT.Image = My.Resources.Res.okYellow
+                                                lblSAT.ForeColor = Color.Black
+                                            Case "LP"
+                                                pbLP.Image = My.Resources.Res.okYellow
+                                                lblLP.ForeColor = Color.Black
+                                        End Select
+                                    End Sub)
                                 Else
                                     bwZerk.ReportProgress(10, String.Format("Skipping: {0}{1}", dsFTP.Tables("dtSubReq").Rows(i).Item("PCode"), Chr(13) & Chr(10)))
                                     dsFTP.Tables("dtSubReq").Rows(i).Delete()
@@ -199,30 +204,35 @@ Public Class frmValidate
                             e.Cancel = True
                             Exit For
                         End If
-                        Select Case dr("PCode")
-                            Case "NS" 'No Subjects
-                                val_Selects(pbNS, lblNS, "No Subjects", "NS")
-                            Case "NM" 'No Maths
-                                val_Selects(pbNM, lblNM, "No Maths", "NM")
-                            Case "MM" 'Multiple Maths
-                                val_Selects(pbMM, lblMM, "Multi Maths", "MM")
+                        ' Each check sets its mark and label, controls of the form, so it runs on the form's thread.
+                        Invoke(Sub()
+                            Select Case dr("PCode")
+                                Case "NS" 'No Subjects
+                                    val_Selects(pbNS, lblNS, "No Subjects", "NS")
+                                Case "NM" 'No Maths
+                                    val_Selects(pbNM, lblNM, "No Maths", "NM")
+                                Case "MM" 'Multiple Maths
+                                    val_Selects(pbMM, lblMM, "Multi Maths", "MM")
 
-                            Case "LAT"
-                                val_LearnStaffEddAtt(pbLAT, lblLAT, AttLearnerGood, "Learner Attendance")
-                            Case "EAT"
-                                val_LearnStaffEddAtt(pbEAT, lblEAT, AttEdGood, "Educator Attendace")
-                            Case "SAT"
-                                val_LearnStaffEddAtt(pbSAT, lblSAT, AttStaffGood, "Staff Attendance")
+                                Case "LAT"
+                                    val_LearnStaffEddAtt(pbLAT, lblLAT, AttLearnerGood, "Learner Attendance")
+                                Case "EAT"
+                                    val_LearnStaffEddAtt(pbEAT, lblEAT, AttEdGood, "Educator Attendace")
+                                Case "SAT"
+                                    val_LearnStaffEddAtt(pbSAT, lblSAT, AttStaffGood, "Staff Attendance")
 
-                            Case "LP"
-                                val_Promotions()
+                                Case "LP"
+                                    val_Promotions()
 
-                        End Select
+                            End Select
+                        End Sub)
                     Next
                     ' Both e-mail checks run whenever at least one requirement remains, whatever
                     ' its PCode.
-                    val_Email()
-                    val_FSschoolEmail()
+                    Invoke(Sub()
+                               val_Email()
+                               val_FSschoolEmail()
+                           End Sub)
                     If (allGood) Then
                         diaResult = vbOK
                     End If
@@ -252,9 +262,6 @@ FinalMessage:
                 bwZerk.ReportProgress(99, "VALIDATION UNSUCCESSFUL" & vbNewLine)
                 If Not isEmailValid Then
                     InvalidEMail()
-                    ' The promotions row label is reused to show the e-mail failure.
-                    lblLP.Text = "Missing/Invalid E-Mail"
-                    lblLP.ForeColor = Color.Red
                 End If
             Else
                 bwZerk.ReportProgress(98, "VALIDATION SUCCESSFUL" & vbNewLine)
@@ -271,6 +278,9 @@ FinalMessage:
             Exit Sub
 
         End If
+        ' The promotions row label is reused to show the e-mail failure.
+        lblLP.Text = "Missing/Invalid E-Mail"
+        lblLP.ForeColor = Color.Red
 
     End Sub
     Dim comVal As New OleDbCommand()
@@ -430,7 +440,7 @@ FinalMessage:
         ' the EMIS code, and everything from character 10 on must be exactly
         ' "@fsschoolsportal.gov.za". Example: a 9-character code followed directly by the domain.
         If strEmail.StartsWith("44") Then
-            If (strEMIS <> strEmail.Substring(0, 9).ToString) Or Not (Mid(strEmail, 10, Len(Trim(strEmail))) = "@fsschoolsportal.gov.za") Then
+            If (strEMIS <> Mid(strEmail, 1, 9)) Or Not (Mid(strEmail, 10, Len(Trim(strEmail))) = "@fsschoolsportal.gov.za") Then
 
                 pbLP.Image = My.Resources.Res.okNot
                 allGood = False
@@ -442,7 +452,7 @@ FinalMessage:
         End If
 
         If strEmailAlt.StartsWith("44") Then
-            If (strEMIS <> strEmailAlt.Substring(0, 9).ToString) Or Not (Mid(strEmailAlt, 10, Len(Trim(strEmailAlt))) = "@fsschoolsportal.gov.za") Then
+            If (strEMIS <> Mid(strEmailAlt, 1, 9)) Or Not (Mid(strEmailAlt, 10, Len(Trim(strEmailAlt))) = "@fsschoolsportal.gov.za") Then
 
                 pbLP.Image = My.Resources.Res.okNot
                 allGood = False

@@ -94,21 +94,23 @@ Module modFTP
             .cbSubmission.ValueMember = vSubCols(0)
             .cbYear.DisplayMember = "DataYear"
             .cbYear.ValueMember = "DataYear"
-            Dim sR As New StreamReader(String.Format("{0}{1}", subFileFolder, subFile))
-            ' The first line holds the column names for dtSubInfo. An empty file leaves line as
-            ' Nothing, so the Split below throws, and nothing here catches it.
-            Dim line As String = sR.ReadLine
-            Dim vCols() As String = line.Split(",")
-            Dim text As String = sR.ReadToEnd
-            vRows = text.Split(vRequirements, StringSplitOptions.RemoveEmptyEntries)
-            Try
-                sR.Close()
-                sR.Dispose()
-            Catch
-            End Try
-            For Each vCol As String In vCols
-                dsFTP.Tables("dtSubInfo").Columns.Add(vCol)
-            Next
+            Using sR As New StreamReader(String.Format("{0}{1}", subFileFolder, subFile))
+                ' The first line holds the column names for dtSubInfo. An empty file leaves line as
+                ' Nothing, so the Split below throws; Using closes the file, and nothing here catches
+                ' it.
+                Dim line As String = sR.ReadLine
+                Dim vCols() As String = line.Split(",")
+                Dim text As String = sR.ReadToEnd
+                vRows = text.Split(vRequirements, StringSplitOptions.RemoveEmptyEntries)
+                Try
+                    sR.Close()
+                    sR.Dispose()
+                Catch
+                End Try
+                For Each vCol As String In vCols
+                    dsFTP.Tables("dtSubInfo").Columns.Add(vCol)
+                Next
+            End Using
             Dim I As Int16 = 0
             ' An Int16 counter limits the schedule to 32,767 data rows.
             For I = 0 To vRows.GetLength(0) - 1
@@ -120,8 +122,8 @@ Module modFTP
                         ' the running version. Any other marker is skipped.
                         If CInt(vVersion(0)) > My.Application.Info.Version.Major Or
                             CInt(vVersion(1)) > My.Application.Info.Version.Minor And CInt(vVersion(0)) = My.Application.Info.Version.Major Or
-                            CInt(vVersion(2)) > My.Application.Info.Version.Build And CInt(vVersion(1)) = My.Application.Info.Version.Minor Or
-                            Not CInt(vVersion(0)) = My.Application.Info.Version.Major And Not CInt(vVersion(1)) = My.Application.Info.Version.Minor And Not CInt(vVersion(2)) = My.Application.Info.Version.Build Then
+                            CInt(vVersion(2)) > My.Application.Info.Version.Build And CInt(vVersion(1)) = My.Application.Info.Version.Minor And
+                            CInt(vVersion(0)) = My.Application.Info.Version.Major Then
                             Dim message As String = String.Format("A newer version of the Errors, Omissions and Submissions utility is now available for submission. " & vbCrLf & vbCrLf &
                                                                   "Would you like to go to the utlities page to download a newer version?")
                             If MessageBox.Show(message, String.Format("Update Required v{0}.{1}.{2} or later", vVersion(0), vVersion(1), vVersion(2)),
@@ -227,7 +229,7 @@ Module modFTP
                     _SubYear = Year(sD)
                     .cbYear.SelectedValue = _SubYear
                 End If
-                tYearDV.RowFilter = String.Format("[DataYear] = '{0}' AND [SurveyNum] = {1} AND [SurveyName] = '{2}'", _SubYear, sV, _SubName)
+                tYearDV.RowFilter = String.Format("[DataYear] = '{0}' AND [SurveyNum] = {1} AND [SurveyName] = '{2}'", _SubYear, sV, _SubName.Replace("'", "''"))
                 .cbSubmission.DataSource = tYearDV
                 If Not sV = 0 Then
                     .cbSubmission.SelectedValue = CStr(sV)
@@ -248,7 +250,7 @@ Module modFTP
         ' Shows only the rows for the selected year, submission number and current _SubName,
         ' sorted by ATC.
         Dim tYearDV As New DataView(dsFTP.Tables("dtSubInfo").DefaultView.ToTable(True, vAtcCols))
-        tYearDV.RowFilter = String.Format("[DataYear] = '{0}' AND [SurveyNum] = {1} AND [SurveyName] = '{2}'", frmMain.cbYear.SelectedValue, frmMain.cbSubmission.SelectedValue, _SubName)
+        tYearDV.RowFilter = String.Format("[DataYear] = '{0}' AND [SurveyNum] = {1} AND [SurveyName] = '{2}'", frmMain.cbYear.SelectedValue, frmMain.cbSubmission.SelectedValue, _SubName.Replace("'", "''"))
         tYearDV.Sort = "ATC"
         Return tYearDV
     End Function

@@ -198,15 +198,15 @@ Module modWarehouse
             Dim SmtpServer As Object = New System.Net.Mail.SmtpClient(My.Settings.SMTPServer)
             SmtpServer.Port = 587
             SmtpServer.UseDefaultCredentials = False
-            SmtpServer.Credentials = New Net.NetworkCredential("emis@province-schools.example", "YOUR_SMTP_PASSWORD")
+            SmtpServer.Credentials = New Net.NetworkCredential("emis@province-schools.example", My.Settings.SMTPPassword)
             SmtpServer.EnableSsl = True
 
-            'Accepts trusted certificates, also when their name differs from the server address
+            'Accepts only trusted certificates issued for the server address
             Net.ServicePointManager.ServerCertificateValidationCallback = AddressOf AcceptAllCertifications
 
             SmtpServer.Send(eMail)
 
-            If sentMail Then
+            If vMail Or vAlt Then
                 eMess += "Mail SENT" & vbCr + vbLf
             Else
                 eMess += "E-Mailed to Trainer only!" & vbCr + vbLf
@@ -217,6 +217,7 @@ Module modWarehouse
         Catch ex As Exception
             eMess += ex.Message & vbCrLf
         Finally
+            eMail.Dispose()
             System.Net.ServicePointManager.ServerCertificateValidationCallback = Nothing
         End Try
 
@@ -226,7 +227,7 @@ ByVal certification As System.Security.Cryptography.X509Certificates.X509Certifi
 ByVal chain As System.Security.Cryptography.X509Certificates.X509Chain,
 ByVal sslPolicyErrors As System.Net.Security.SslPolicyErrors) _
 As Boolean
-        Return (sslPolicyErrors And Not System.Net.Security.SslPolicyErrors.RemoteCertificateNameMismatch) = System.Net.Security.SslPolicyErrors.None
+        Return sslPolicyErrors = System.Net.Security.SslPolicyErrors.None
 
     End Function
 

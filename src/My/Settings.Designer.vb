@@ -90,6 +90,14 @@ Namespace My
                 Return CType(Me("SMTPServer"),String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public ReadOnly Property SMTPPassword() As String
+            Get
+                Return CType(Me("SMTPPassword"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

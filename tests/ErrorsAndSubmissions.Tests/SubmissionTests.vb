@@ -38,6 +38,8 @@ Public Class SubmissionTests
                "INSERT INTO Educator_Attendance SELECT 1, WeekID FROM Learner_Attendance WHERE ClassID = 1 AND WeekID NOT IN (SELECT WeekID FROM Educator_Attendance)")
         Dim upload As String = Path.Combine(Ui.StandIns, "ftp", "Data" & Now.Year, If(Now.Month < 7, "AnnualSurvey", "SnapSurvey"), "441234567.zip")
         If File.Exists(upload) Then File.Delete(upload)
+        ' the validation's marks may change only on the form's own thread
+        Control.CheckForIllegalCrossThreadCalls = True
         Ui.Run(Sub()
                    Dim f = OpenTab()
                    Assert.Equal(CStr(Now.Year), f.cbYear.Text)
@@ -51,6 +53,7 @@ Public Class SubmissionTests
                    End Using
                    Assert.True(modFTP._UploadedDB)
                End Sub)
+        Control.CheckForIllegalCrossThreadCalls = False
         Assert.Equal(New FileInfo(upload).Length, modFTP._ZipSize)
     End Sub
 
@@ -59,6 +62,10 @@ Public Class SubmissionTests
         Deploy("UPDATE Promotions SET YearPromoted = YearPromoted - 1")
         Ui.Run(Sub()
                    Dim f = OpenTab()
+                   ' requirements that end today still apply
+                   For Each req As DataRow In modFTP.dsFTP.Tables("dtSubReq").Rows
+                       req("EDate") = Now.ToString("yyyy-MM-dd")
+                   Next
                    Dim log As String = ""
                    Using d As New Dialogs(Function(dialog, message)
                                               If TypeOf dialog Is frmValidate AndAlso dialog.Text = "Validation Failed" Then
@@ -103,6 +110,13 @@ Public Class SubmissionTests
                        Assert.False(modFTP.loadSubmissions())
                        Assert.True(d.Saw("Unable to get Submission Years!"))
 
+                       ' older builds, in all three parts or with a higher build number only
+                       For Each older In {"2.0.1", "2.1.5"}
+                           File.WriteAllText(schedule, rows & "-=" & older & "=-" & vbCrLf & "<!~PCode,Indep~!>" & vbCrLf & "NS,True")
+                           Assert.NotNull(modFTP.prepareSubmissionInfo())
+                       Next
+                       Assert.False(d.Saw("Update Required"))
+
                        File.WriteAllText(schedule, rows & "-=9.0.0=-" & vbCrLf & "<!~PCode,Indep~!>" & vbCrLf & "NS,True")
                        Assert.Null(modFTP.prepareSubmissionInfo())
                        Assert.True(d.Saw("Update Required v9.0.0 or later"))
@@ -125,5 +139,47 @@ Public Class SubmissionTests
                    Ui.WaitFor(Function() Not f.bwEO.IsBusy)
                    Assert.Equal("ftp://127.0.0.1", modFTP.host)
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ValidationRunsAfreshOnTheSameForm()
+        Deploy("")
+        Ui.Run(Sub()
+                   OpenTab()
+                   modFTP.getLatestLurits()
+                   Dim v As New frmValidate
+                   For run As Integer = 1 To 2
+                       Dim log As String = "", earlier As Integer = v.rtbInfo.TextLength
+                       Using d As New Dialogs(Function(dialog, message)
+                                                  If dialog Is v AndAlso v.rtbInfo.Text.Substring(earlier).Contains("Retry the Submission") Then log = v.rtbInfo.Text.Substring(earlier) : Return DialogResult.Abort
+                                                  Return If(dialog Is v, DialogResult.None, DialogResult.OK)
+                                              End Function)
+                           v.ShowDialog()
+                       End Using
+                       Assert.Contains("No Subjects: Failed!", log)
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ScheduleDownloadRetriesAfterAnError()
+        Dim schedule As String = modFTP.subFileFolder & modFTP.subFile
+        Ui.Run(Sub()
+                   modFTP.host = Global.ErrorsAndSubmissions.My.MySettings.Default.FTPIP
+                   modFTP.username = modFTP._FTPUser
+                   Dim password As String = modFTP._FTPPass
+                   modFTP._FTPPass = "wrong"
+                   Dim asked As Integer = 0
+                   ' the user puts the connection right and picks Retry
+                   Using d As New Dialogs(Function(dialog, message)
+                                              modFTP._FTPPass = password
+                                              asked += 1
+                                              Return If(asked = 1, DialogResult.Retry, DialogResult.Cancel)
+                                          End Function)
+                       Assert.True(New FTP().GetFile(New ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True}, Nothing))
+                       Assert.True(d.Saw("Error Retrieving Submission Info!"))
+                   End Using
+               End Sub)
+        Assert.StartsWith("SurveyNum,", File.ReadAllText(schedule))
     End Sub
 End Class

@@ -6,8 +6,8 @@ Imports ErrorsAndSubmissions
 Public Class WarehouseTests
 
     ''' <summary>The warehouse, SEWData, the import period in the registry and the portal's latest patch.</summary>
-    Private Shared Sub PrepareWarehouse()
-        Ui.MakeDb(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DESTATSData.db"), "stubs/warehouse.sql", "tests/data/warehouse.sql")
+    Private Shared Sub PrepareWarehouse(Optional ByVal more As String = "")
+        Ui.MakeDb(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DESTATSData.db"), "stubs/warehouse.sql", "tests/data/warehouse.sql", more)
         Ui.MakeDb(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEWData.db"), "stubs/sew.sql", "tests/data/sew.sql")
         Using key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\VB and VBA Program Settings\EMISWarehouse\ErrorsOmissions")
             key.SetValue("Year", "2026")
@@ -15,6 +15,9 @@ Public Class WarehouseTests
         End Using
         File.WriteAllText(Path.Combine(Ui.StandIns, "portal", "EMISPortal", "SASAMS.txt"), "20.2.0" & vbCrLf)
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:8080")
+        ' the test host's settings come from its own program's config; the mail account's password is in App.config alone
+        Dim settings = CType(Global.System.Configuration.ConfigurationManager.GetSection("applicationSettings/ErrorsAndSubmissions.My.MySettings"), Global.System.Configuration.ClientSettingsSection)
+        Global.ErrorsAndSubmissions.My.MySettings.Default("SMTPPassword") = settings.Settings.Get("SMTPPassword").Value.ValueXml.InnerText
     End Sub
 
     ''' <summary>Runs the warehouse check on database; returns the mails that the stand-in received meanwhile.</summary>
@@ -66,7 +69,7 @@ Public Class WarehouseTests
         Dim dir As String = Ui.TempDir("warehouse-trainer")
         Dim mail As String = RunWarehouseCheck(Ui.MakeSchool(Path.Combine(dir, "Eden Primary 441234567.mdb"), "UPDATE General_Info SET EMail = 'not an address'")).Single()
         Assert.Contains("To: trainer@district.co.za, cm@district.co.za", mail)
-        Assert.False(File.Exists(Path.Combine(dir, "OmissionReports", "Errors.txt")))
+        Assert.Contains("E-Mailed to Trainer only!", File.ReadAllText(Path.Combine(dir, "OmissionReports", "Errors.txt")))
     End Sub
 
     <Fact>
@@ -77,5 +80,27 @@ Public Class WarehouseTests
         RunWarehouseCheck(Ui.MakeSchool(Path.Combine(dir, "Eden Primary 441234567.mdb"), "UPDATE General_Info SET EMail = 'not an address', EmisCode = '440000000'"))
         Assert.True(File.Exists(Path.Combine(dir, "OmissionReports", "Eden Primary 441234567.pdf")))
         Assert.Contains("No Valid E-Mail Found!", File.ReadAllText(Path.Combine(dir, "OmissionReports", "Errors.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub WarehouseCheckSendsNoMailToAServerWhoseCertificateNamesAnotherHost()
+        PrepareWarehouse()
+        Dim dir As String = Ui.TempDir("warehouse-host")
+        ' the stand-in's certificate is issued for 127.0.0.1 only
+        Global.ErrorsAndSubmissions.My.MySettings.Default("SMTPServer") = "localhost"
+        Try
+            Assert.Empty(RunWarehouseCheck(Ui.MakeSchool(Path.Combine(dir, "Eden Primary 441234567.mdb"))))
+        Finally
+            Global.ErrorsAndSubmissions.My.MySettings.Default("SMTPServer") = "127.0.0.1"
+        End Try
+        Assert.DoesNotContain("Mail SENT", File.ReadAllText(Path.Combine(dir, "OmissionReports", "Errors.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub WarehouseCheckLogsAFailedDuplicatesLookup()
+        PrepareWarehouse("DROP VIEW vw_DuplicateLearners")
+        Dim dir As String = Ui.TempDir("warehouse-noview")
+        Assert.Single(RunWarehouseCheck(Ui.MakeSchool(Path.Combine(dir, "Eden Primary 441234567.mdb"))))
+        Assert.Contains("getDuplicates - ", File.ReadAllText(Path.Combine(dir, "OmissionReports", "Errors.txt")))
     End Sub
 End Class
