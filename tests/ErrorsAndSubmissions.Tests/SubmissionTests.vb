@@ -40,20 +40,23 @@ Public Class SubmissionTests
         If File.Exists(upload) Then File.Delete(upload)
         ' the validation's marks may change only on the form's own thread
         Control.CheckForIllegalCrossThreadCalls = True
-        Ui.Run(Sub()
-                   Dim f = OpenTab()
-                   Assert.Equal(CStr(Now.Year), f.cbYear.Text)
-                   Assert.Equal(If(Now.Month < 7, "Annual Survey", "Snap Survey"), f.cbSubmission.Text)
-                   Assert.Equal({"Principal Declaration", If(Now.Month < 7, "Staff Establishment", "Class Timetable")}, modFTP.lbls.Select(Function(l) l.Text).ToArray())
-                   Assert.True(f.pbSubmit.Enabled)
-                   Using d As New Dialogs(Function(dialog, message) If(TypeOf dialog Is frmValidate AndAlso Not CType(dialog, frmValidate).pbOK.Enabled, DialogResult.None, DialogResult.OK))
-                       Ui.Invoke(f, "pbSubmit_Click", f.pbSubmit, EventArgs.Empty)
-                       Ui.WaitFor(Function() d.Seen.Count > 0)
-                       Assert.StartsWith("Submission Successful", d.Seen.Single())
-                   End Using
-                   Assert.True(modFTP._UploadedDB)
-               End Sub)
-        Control.CheckForIllegalCrossThreadCalls = False
+        Try
+            Ui.Run(Sub()
+                       Dim f = OpenTab()
+                       Assert.Equal(CStr(Now.Year), f.cbYear.Text)
+                       Assert.Equal(If(Now.Month < 7, "Annual Survey", "Snap Survey"), f.cbSubmission.Text)
+                       Assert.Equal({"Principal Declaration", If(Now.Month < 7, "Staff Establishment", "Class Timetable")}, modFTP.lbls.Select(Function(l) l.Text).ToArray())
+                       Assert.True(f.pbSubmit.Enabled)
+                       Using d As New Dialogs(Function(dialog, message) If(TypeOf dialog Is frmValidate AndAlso Not CType(dialog, frmValidate).pbOK.Enabled, DialogResult.None, DialogResult.OK))
+                           Ui.Invoke(f, "pbSubmit_Click", f.pbSubmit, EventArgs.Empty)
+                           Ui.WaitFor(Function() d.Seen.Count > 0)
+                           Assert.StartsWith("Submission Successful", d.Seen.Single())
+                       End Using
+                       Assert.True(modFTP._UploadedDB)
+                   End Sub)
+        Finally
+            Control.CheckForIllegalCrossThreadCalls = False
+        End Try
         Assert.Equal(New FileInfo(upload).Length, modFTP._ZipSize)
     End Sub
 
