@@ -87,7 +87,7 @@ Public Module Crypt
                 Exit Function
             End If
 
-            DC = "Oeps!" & vbNewLine & vbNewLine & loEx.Message.ToString()
+            DC = "Oeps!" & vbNewLine & vbNewLine & loEx.Message
             Exit Function
 
         Finally

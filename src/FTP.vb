@@ -64,7 +64,7 @@ Public Class FTP
             Return True
 
         Catch ex As Exception
-            If MessageBox.Show("Make Sure you're Internet Connection is set up" & vbCrLf & vbCrLf & ex.Message.ToString, "Error Retrieving IP Info!", _
+            If MessageBox.Show("Make Sure you're Internet Connection is set up" & vbCrLf & vbCrLf & ex.Message, "Error Retrieving IP Info!", _
                             MessageBoxButtons.RetryCancel, MessageBoxIcon.Error) = Windows.Forms.DialogResult.Retry Then
                 bw.ReportProgress(0, "Retrying: Checking IP Settings...")
                 Return GetFTPSettings(bw, e, useAlt)
@@ -94,7 +94,6 @@ Public Class FTP
 
         Try
             Directory.CreateDirectory(subFileFolder)
-            Dim file As New IO.FileInfo(subFileFolder & subFile)
             outputStream = New IO.FileStream(subFileFolder & subFile, FileMode.Create)
 
             reqFTP = WebRequest.Create(New Uri(String.Format("{0}/{1}", host, subFile)))
@@ -111,15 +110,14 @@ Public Class FTP
             response = reqFTP.GetResponse()
             Using ftpStream As IO.Stream = response.GetResponseStream()
 
-                Dim bufferSize As Integer = 2048
-                Dim buffer As Byte() = New Byte(bufferSize - 1) {}
+                Dim buffer As Byte() = New Byte(_bufferSize - 1) {}
 
-                Dim bytesRead As Integer = ftpStream.Read(buffer, 0, bufferSize)
+                Dim bytesRead As Integer = ftpStream.Read(buffer, 0, _bufferSize)
 
                 While (bytesRead > 0)
                     outputStream.Write(buffer, 0, bytesRead)
 
-                    bytesRead = ftpStream.Read(buffer, 0, bufferSize)
+                    bytesRead = ftpStream.Read(buffer, 0, _bufferSize)
                 End While
 
                 ftpStream.Close()
@@ -153,7 +151,7 @@ Public Class FTP
             End If
 
 
-            If MessageBox.Show("Unable to get submission details: " & vbCrLf & vbCrLf & ex.Message.ToString, "Error Retrieving Submission Info!", _
+            If MessageBox.Show("Unable to get submission details: " & vbCrLf & vbCrLf & ex.Message, "Error Retrieving Submission Info!", _
                             MessageBoxButtons.RetryCancel, MessageBoxIcon.Error) = Windows.Forms.DialogResult.Retry Then
                 bw.ReportProgress(0, "Retrying: Getting Submission Information...")
                 Return GetFile(bw, e)
@@ -289,8 +287,6 @@ Public Class FTP
     End Function
 
     Private Function UploadedFileFTPCheck(ByVal subFTPFile As String) As Boolean
-
-        Dim buffer(_bufferSize - 1) As Byte
 
         Dim response As System.Net.FtpWebResponse
 

@@ -10,9 +10,8 @@ Partial Public Class frmMain
 
     Public Sub checkAttendance(ByRef dta As DataTable, ByRef dtal As DataTable, ByVal atSchool As Boolean, Optional ByVal validateAtt As Boolean = False)
         Dim cmdAtt As New OleDbCommand
-        Dim daAtt As OleDbDataAdapter
         Dim dtAttSub As DataTable
-        Dim sDateL, sDateES, endDateLearners, endDateES, theDA As String
+        Dim sDateL, sDateES, endDateLearners, endDateES As String
         Dim ar2(), ar1(1) As Object
         Dim dr2, dr As DataRow
         Dim i, j As Integer
@@ -160,8 +159,6 @@ Partial Public Class frmMain
         Dim de As Date = theEnd
         Dim dbE As Object
         Dim dtLearner As DataTable
-        Dim dw As DateTime
-        Dim Classess As DataTable
 
         da = New OleDbDataAdapter
         dt = New DataTable
@@ -238,9 +235,6 @@ Partial Public Class frmMain
     End Sub
     Public Function checkColumns(ByVal sTbl As String, ByVal sCol As String) As Boolean
         Dim cmd As OleDbCommand
-        Dim daSubjects As OleDb.OleDbDataAdapter
-        Dim dt As DataTable
-        Dim dv As DataView
 
         conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & (tbDB.Text) & ";Jet OLEDB:Database Password=" & vPwd & ";"
         cmd = New OleDb.OleDbCommand

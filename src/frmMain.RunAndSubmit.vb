@@ -79,7 +79,7 @@ Partial Public Class frmMain
                 ' splits into 3 parts, so the upper bound is 2. Any other shape leaves
                 ' NewerVersion False. A part that is not numeric makes CInt throw, which ends up
                 ' in the "Unable to check for updates!" handler.
-                Dim vArr As String() = CStr(newestES).Split(".")
+                Dim vArr As String() = newestES.Split(".")
                 If vArr.GetUpperBound(0) = 2 Then
                     If CInt(vArr(0)) > My.Application.Info.Version.Major Then
                         NewerVersion = True
@@ -297,7 +297,7 @@ Partial Public Class frmMain
                 MessageBox.Show("Missing EMQ File", "No File!", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
             End If
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString, "EMQ Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message, "EMQ Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             tbDB.BackColor = Color.White
             EP1.SetError(tbDB, "")
             PB.Value = 0

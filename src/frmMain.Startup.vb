@@ -42,7 +42,7 @@ Partial Public Class frmMain
 
     Private Sub prepForm()
         ' BaseDirectory ends with a path separator, so the file name is appended directly.
-        HelpProvider1.HelpNamespace = AppDomain.CurrentDomain.BaseDirectory.ToString & "EO.CHM"
+        HelpProvider1.HelpNamespace = AppDomain.CurrentDomain.BaseDirectory & "EO.CHM"
         ' Only Major.Minor.Build is shown; the revision number is left out.
         Me.Text = "SA-SAMS Data Errors, Omissions & Submissions - v" & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
 

@@ -18,10 +18,10 @@ Partial Public Class frmMain
         Dim theMatched As Boolean = False
         Dim thMatched As Boolean = False
         Try
-            eMess = tbDB.Text.ToString & vbNewLine
+            eMess = tbDB.Text & vbNewLine
             ' The test is case-sensitive, so a path ending in ".MDB" is rejected.
             If tbDB.Text.Contains(".mdb") Then
-                getVals(tbDB.Text.ToString)
+                getVals(tbDB.Text)
                 If CreateOmissionsFolder(thePath) Then
                     Dim dt_OmissionsQ As New DataSet
                     If Not dt_OmissionsQ Is Nothing Then
@@ -328,7 +328,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             ' When AtEMIS is set, errors only accumulate in eMess and no dialog is shown.
             If AtEMIS Then
-                eMess &= "getInfo - " & ex.Message.ToString & vbNewLine
+                eMess &= "getInfo - " & ex.Message & vbNewLine
             Else
                 MessageBox.Show("Error Number: " & Err.Number.ToString & " getInfo()" & vbNewLine & _
                 "Description: " & Err.Description, "The Err Object", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -63,11 +63,9 @@ Module modFTP
     Private vAtcCols() As String = {"ATC", "Attachment", "SurveyNum", "SurveyName", "DataYear"}
 
     ''' <summary>
-    ''' The Boolean result comes back as the string "True" or "False". Any failure reading the
-    ''' default proxy returns "False", including when it has no address.
+    ''' Any failure reading the default proxy returns False, including when it has no address.
     ''' </summary>
-    Friend Function proxC() As String
-        Dim objWPR As New WebProxy
+    Friend Function proxC() As Boolean
         Try
             _Prox = WebProxy.GetDefaultProxy.Address.Host
             _ProxPort = WebProxy.GetDefaultProxy.Address.Port
@@ -240,7 +238,7 @@ Module modFTP
                 Return True
             End With
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString, "Unable to get Submission Years!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message, "Unable to get Submission Years!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
 
@@ -260,7 +258,7 @@ Module modFTP
     ''' </summary>
     Friend Function getLatestLurits() As String
         Dim LatestCreationTime As Date = "1999/01/01"
-        Dim oDirectory As New DirectoryInfo(_LuritsPath), fDirectory As DirectoryInfo, oFiles() As FileInfo, oFile As FileInfo
+        Dim oDirectory As New DirectoryInfo(_LuritsPath), fDirectory As DirectoryInfo, oFile As FileInfo
         _LuritsDataLatest = ""
         _LuritsPathLatest = ""
         If oDirectory.Exists Then

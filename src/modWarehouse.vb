@@ -85,9 +85,9 @@ Module modWarehouse
         Catch ex As Exception
             If thePath = "" Then
                 'Just for testing purposes!
-                thePath = System.AppDomain.CurrentDomain.BaseDirectory.ToString
+                thePath = System.AppDomain.CurrentDomain.BaseDirectory
             End If
-            eMess += ex.Message.ToString & vbCr + vbLf
+            eMess += ex.Message & vbCr + vbLf
             Return False
         End Try
     End Function
@@ -124,7 +124,7 @@ Module modWarehouse
             Return True
 
         Catch ex As Exception
-            eMess += ex.Message.ToString & vbCr + vbLf
+            eMess += ex.Message & vbCr + vbLf
             Return False
         End Try
     End Function
@@ -173,7 +173,7 @@ Module modWarehouse
 
             eMail.IsBodyHtml = True
 
-            Dim htmlString = IO.File.ReadAllText(IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory.ToString, "AppCode", "PortMail.html"))
+            Dim htmlString = IO.File.ReadAllText(IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "AppCode", "PortMail.html"))
 
             mBody &= "Thank You! " & "<br /><br />"
             mBody &= "EMIS has received your SA-SAMS Database & it was successfully uploaded to the Provincial Warehouse. " & "<br /><br />"
@@ -262,7 +262,7 @@ As Boolean
             Return True
         Catch ex As Exception
             If AtEMIS Then
-                eMess &= "testConnection - " & ex.Message.ToString & vbNewLine
+                eMess &= "testConnection - " & ex.Message & vbNewLine
             Else
                 MessageBox.Show("Error Number: " & Err.Number.ToString & " testConnection()" & vbNewLine & _
                 "Description: " & Err.Description, "The Err Object", MessageBoxButtons.OK, MessageBoxIcon.Error)
