@@ -25,7 +25,7 @@ Partial Class frmValidate
         Me.components = New System.ComponentModel.Container()
         Me.tmrStart = New System.Windows.Forms.Timer(Me.components)
         Me.lblProg = New System.Windows.Forms.Label()
-        Me.bwZerk = New System.ComponentModel.BackgroundWorker()
+        Me.bwValidate = New System.ComponentModel.BackgroundWorker()
         Me.lblPerc = New System.Windows.Forms.Label()
         Me.lblSpeed = New System.Windows.Forms.Label()
         Me.lblSize = New System.Windows.Forms.Label()
@@ -72,10 +72,10 @@ Partial Class frmValidate
         Me.lblProg.Size = New System.Drawing.Size(363, 13)
         Me.lblProg.TabIndex = 2
         '
-        'bwZerk
+        'bwValidate
         '
-        Me.bwZerk.WorkerReportsProgress = True
-        Me.bwZerk.WorkerSupportsCancellation = True
+        Me.bwValidate.WorkerReportsProgress = True
+        Me.bwValidate.WorkerSupportsCancellation = True
         '
         'lblPerc
         '
@@ -390,7 +390,7 @@ Partial Class frmValidate
 
     Friend WithEvents tmrStart As Timer
     Friend WithEvents lblProg As Label
-    Friend WithEvents bwZerk As System.ComponentModel.BackgroundWorker
+    Friend WithEvents bwValidate As System.ComponentModel.BackgroundWorker
     Friend WithEvents lblPerc As Label
     Friend WithEvents lblSpeed As Label
     Friend WithEvents lblSize As Label

@@ -9,11 +9,11 @@ Public Class frmValidate
     ''' the worker completes.
     ''' </summary>
     Private goValidate As Int16 = 0
-    Private Sub Cancel_Click(sender As Object, e As EventArgs) Handles pbCancel.Click
+    Private Sub pbCancel_Click(sender As Object, e As EventArgs) Handles pbCancel.Click
         ' pbCancel also has a Cancel dialog result, so clicking it closes a modal dialog after
         ' requesting the worker to stop.
-        If bwZerk.IsBusy Then
-            bwZerk.CancelAsync()
+        If bwValidate.IsBusy Then
+            bwValidate.CancelAsync()
         End If
     End Sub
 
@@ -44,12 +44,12 @@ Public Class frmValidate
     End Sub
 
 
-    Private Sub frmUpload_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub frmValidate_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         Try
             ' Closing requests a stop from a running worker so it does not keep reporting to a
             ' closed form.
-            If (bwZerk.IsBusy) Then
-                bwZerk.CancelAsync()
+            If (bwValidate.IsBusy) Then
+                bwValidate.CancelAsync()
             End If
 
         Catch
@@ -76,8 +76,8 @@ Public Class frmValidate
             tmrStart.Enabled = False
             _UploadedDB = False
             ' A run on the same form starts again from no results.
-            checkedSelects = False : checkedAtt = False : allGood = True : allShit = False : isEmailValid = True
-            bwZerk.RunWorkerAsync()
+            checkedSelects = False : checkedAtt = False : allGood = True : setupFailed = False : isEmailValid = True
+            bwValidate.RunWorkerAsync()
         End If
     End Sub
 
@@ -86,26 +86,26 @@ Public Class frmValidate
     Private checkedAtt As Boolean = False
 
     ''' <summary>
-    ''' allGood is cleared by any failed check. allShit marks a setup failure (connection or
+    ''' allGood is cleared by any failed check. setupFailed marks a setup failure (connection or
     ''' settings) and takes precedence over both cancellation and check results.
     ''' </summary>
     Private allGood As Boolean = True
-    Private allShit As Boolean = False
+    Private setupFailed As Boolean = False
 
     ''' <summary>
-    ''' 3 equals vbAbort, so the dialog returns Abort unless a later path sets OK or Cancel.
+    ''' The dialog returns Abort unless a later path sets OK or Cancel.
     ''' </summary>
-    Private diaResult As Int16 = 3
+    Private diaResult As Int16 = vbAbort
 
 
 
-    Private Sub bwZerk_DoWork(sender As Object, e As DoWorkEventArgs) Handles bwZerk.DoWork
+    Private Sub bwZerk_DoWork(sender As Object, e As DoWorkEventArgs) Handles bwValidate.DoWork
         ' A cancel before any work goes directly to the final message.
-        If (bwZerk.CancellationPending) Then
+        If (bwValidate.CancellationPending) Then
             e.Cancel = True
             GoTo FinalMessage
         End If
-        bwZerk.ReportProgress(3, "Initializing Processes..." & vbNewLine)
+        bwValidate.ReportProgress(3, "Initializing Processes..." & vbNewLine)
 
         If testConnection(_LuritsDataLatest) Then
 
@@ -117,17 +117,17 @@ Public Class frmValidate
             Dim dr As DataRow
 
             If (dsFTP.Tables("dtSubReq").Rows.Count > 0) Then
-                bwZerk.ReportProgress(3, "Loading School Settings..." & vbNewLine)
+                bwValidate.ReportProgress(3, "Loading School Settings..." & vbNewLine)
                 DSAttInfo.Tables.Add("GIVal")
 
                 If frmMain.getInfo(spMainQ(), DSAttInfo.Tables("GIVal"), False, Nothing, True) Then
-                    bwZerk.ReportProgress(3, "Checking Validation Requirements..." & vbNewLine)
+                    bwValidate.ReportProgress(3, "Checking Validation Requirements..." & vbNewLine)
                     IndepSchool = DSAttInfo.Tables("GIVal").Rows(0).Item("IndependentSchool")
                     SpecSchool = DSAttInfo.Tables("GIVal").Rows(0).Item("SpecialSchool")
                     ECDCenter = DSAttInfo.Tables("GIVal").Rows(0).Item("ECDCenter")
 
                     For i = 0 To dsFTP.Tables("dtSubReq").Rows.Count - 1
-                        If (bwZerk.CancellationPending) Then
+                        If (bwValidate.CancellationPending) Then
                             e.Cancel = True
                             Exit For
                         End If
@@ -169,38 +169,38 @@ Public Class frmValidate
                                         End Select
                                     End Sub)
                                 Else
-                                    bwZerk.ReportProgress(10, String.Format("Skipping: {0}{1}", dsFTP.Tables("dtSubReq").Rows(i).Item("PCode"), Chr(13) & Chr(10)))
+                                    bwValidate.ReportProgress(10, String.Format("Skipping: {0}{1}", dsFTP.Tables("dtSubReq").Rows(i).Item("PCode"), Chr(13) & Chr(10)))
                                     dsFTP.Tables("dtSubReq").Rows(i).Delete()
                                     ' Stepping i back makes the next pass look at the row that
                                     ' moves into this index once the current one is removed.
                                     i -= 1
                                 End If
                             Else
-                                bwZerk.ReportProgress(1, "No School Settings Found!" & vbNewLine)
+                                bwValidate.ReportProgress(1, "No School Settings Found!" & vbNewLine)
                                 ' CancelAsync makes the validation loop stop on its first pass.
-                                ' Because allShit is tested first, the final message reports an
+                                ' Because setupFailed is tested first, the final message reports an
                                 ' error, not a cancellation.
-                                allShit = True
-                                bwZerk.CancelAsync()
+                                setupFailed = True
+                                bwValidate.CancelAsync()
                                 Exit For
                             End If
                         End If
                     Next
                 Else
-                    bwZerk.ReportProgress(1, "Failure Getting School Settings!" & vbNewLine)
-                    allShit = True
-                    bwZerk.CancelAsync()
+                    bwValidate.ReportProgress(1, "Failure Getting School Settings!" & vbNewLine)
+                    setupFailed = True
+                    bwValidate.CancelAsync()
                 End If
 
-                bwZerk.ReportProgress(3, "Starting Validation..." & vbNewLine)
-                bwZerk.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
+                bwValidate.ReportProgress(3, "Starting Validation..." & vbNewLine)
+                bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
                 If dsFTP.Tables("dtSubReq").Rows.Count > 0 Then
                     DSAttInfo.Tables.Add("Selects")
                     DSAttInfo.Tables.Add("EduStaffAttWeeklyValidate")
                     DSAttInfo.Tables.Add("LearnerAttClassValidate")
 
                     For Each dr In dsFTP.Tables("dtSubReq").Rows
-                        If (bwZerk.CancellationPending) Then
+                        If (bwValidate.CancellationPending) Then
                             e.Cancel = True
                             Exit For
                         End If
@@ -244,27 +244,27 @@ Public Class frmValidate
                 End If
             End If
         Else
-            allShit = True
-            bwZerk.ReportProgress(1, "Failure Connecting to the Database!" & vbNewLine)
+            setupFailed = True
+            bwValidate.ReportProgress(1, "Failure Connecting to the Database!" & vbNewLine)
         End If
 
 FinalMessage:
         ' Clearing the tables lets a later run add GIVal, Selects and the attendance tables again
         ' without a duplicate table name.
         DSAttInfo.Tables.Clear()
-        bwZerk.ReportProgress(0, Environment.NewLine)
-        If (allShit) Then
-            bwZerk.ReportProgress(99, "VALIDATION ERROR" & vbNewLine)
+        bwValidate.ReportProgress(0, Environment.NewLine)
+        If (setupFailed) Then
+            bwValidate.ReportProgress(99, "VALIDATION ERROR" & vbNewLine)
         Else
-            If (bwZerk.CancellationPending) Then
-                bwZerk.ReportProgress(99, "VALIDATION CANCELLED" & vbNewLine)
+            If (bwValidate.CancellationPending) Then
+                bwValidate.ReportProgress(99, "VALIDATION CANCELLED" & vbNewLine)
             ElseIf Not allGood Then
-                bwZerk.ReportProgress(99, "VALIDATION UNSUCCESSFUL" & vbNewLine)
+                bwValidate.ReportProgress(99, "VALIDATION UNSUCCESSFUL" & vbNewLine)
                 If Not isEmailValid Then
                     InvalidEMail()
                 End If
             Else
-                bwZerk.ReportProgress(98, "VALIDATION SUCCESSFUL" & vbNewLine)
+                bwValidate.ReportProgress(98, "VALIDATION SUCCESSFUL" & vbNewLine)
             End If
         End If
 
@@ -286,7 +286,7 @@ FinalMessage:
     Dim comVal As New OleDbCommand()
     Private Sub val_Selects(ByRef pb As PictureBox, ByRef lbl As Label, aCat As String, aCol As String)
         pb.Image = My.Resources.Res.okNotOrange
-        bwZerk.ReportProgress(0, String.Format("Validating {0}...{1}", aCat, Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating {0}...{1}", aCat, Chr(13) & Chr(10)))
 
         ' Selects is queried once and shared by NS, NM and MM. Each check then reads only its own
         ' column from row 0.
@@ -308,25 +308,25 @@ FinalMessage:
         If (DSAttInfo.Tables("Selects").Rows.Count = 0) Then
             pb.Image = My.Resources.Res.ok
             lbl.ForeColor = Color.Green
-            bwZerk.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, Chr(13) & Chr(10)))
         Else
             If (DSAttInfo.Tables("Selects").Rows(0)(aCol) > 0) Then
                 pb.Image = My.Resources.Res.okNot
                 lbl.ForeColor = Color.Red
                 allGood = False
-                bwZerk.ReportProgress(1, String.Format("{0}: Failed!{1}", aCat, Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(1, String.Format("{0}: Failed!{1}", aCat, Chr(13) & Chr(10)))
             Else
                 pb.Image = My.Resources.Res.ok
                 lbl.ForeColor = Color.Green
-                bwZerk.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, Chr(13) & Chr(10)))
             End If
         End If
-        bwZerk.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
+        bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
 
     End Sub
     Private Sub val_LearnStaffEddAtt(ByRef pb As PictureBox, ByRef lbl As Label, ByRef AttGood As Boolean, aCat As String)
         pb.Image = My.Resources.Res.okNotOrange
-        bwZerk.ReportProgress(0, String.Format("Validating {0}...{1}", aCat, Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating {0}...{1}", aCat, Chr(13) & Chr(10)))
         ' The attendance tables are filled once and shared by LAT, EAT and SAT. Each later call
         ' only reads the flag it was given.
         If Not checkedAtt Then
@@ -336,20 +336,20 @@ FinalMessage:
         If AttGood Then
             pb.Image = My.Resources.Res.ok
             lbl.ForeColor = Color.Green
-            bwZerk.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, Chr(13) & Chr(10)))
         Else
             pb.Image = My.Resources.Res.okNot
             allGood = False
             lbl.ForeColor = Color.Red
-            bwZerk.ReportProgress(1, String.Format("{0}: Failed!{1}", aCat, Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(1, String.Format("{0}: Failed!{1}", aCat, Chr(13) & Chr(10)))
         End If
-        bwZerk.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
+        bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
 
     End Sub
     Private Sub val_Promotions()
 
         pbLP.Image = My.Resources.Res.okNotOrange
-        bwZerk.ReportProgress(0, String.Format("Validating Learner Promotions...{0}", Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating Learner Promotions...{0}", Chr(13) & Chr(10)))
 
         comVal.CommandText = "SELECT Max(Promotions.YearPromoted) AS YIP" & " FROM Promotions"
         If (conSub.State <> ConnectionState.Open) Then
@@ -366,33 +366,33 @@ FinalMessage:
         If (_LatestPromotions = _SubYear) Then
             pbLP.Image = My.Resources.Res.ok
             lblLP.ForeColor = Color.Green
-            bwZerk.ReportProgress(2, String.Format("Learner Promotions: Successful!{0}", Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(2, String.Format("Learner Promotions: Successful!{0}", Chr(13) & Chr(10)))
         ElseIf (_LatestPromotions < _SubYear) Then
             If (_SubFolder.ToLower.Contains("january") Or _SubFolder.ToLower.Contains("february")) And CInt(_LatestPromotions) = (CInt(_SubYear) - 1) Then
                 pbLP.Image = My.Resources.Res.ok
                 lblLP.ForeColor = Color.Green
-                bwZerk.ReportProgress(2, String.Format("Learner {0} Promotions: Successful!{1}", CInt(_SubYear) - 1, Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(2, String.Format("Learner {0} Promotions: Successful!{1}", CInt(_SubYear) - 1, Chr(13) & Chr(10)))
             Else
                 pbLP.Image = My.Resources.Res.okNot
                 lblLP.ForeColor = Color.Red
                 allGood = False
-                bwZerk.ReportProgress(1, String.Format("Learner Promotions: Failed - Not Done!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(1, String.Format("Learner Promotions: Failed - Not Done!{0}", Chr(13) & Chr(10)))
 
             End If
         Else
             pbLP.Image = My.Resources.Res.okNot
             lblLP.ForeColor = Color.Red
             allGood = False
-            bwZerk.ReportProgress(1, String.Format("Learner Promotions: Failed - Future Promotions Done!{0}", Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(1, String.Format("Learner Promotions: Failed - Future Promotions Done!{0}", Chr(13) & Chr(10)))
 
         End If
-        bwZerk.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
+        bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
 
     End Sub
     Private Sub val_Email()
 
         pbLP.Image = My.Resources.Res.okNotOrange
-        bwZerk.ReportProgress(0, String.Format("Validating School Email...{0}", Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating School Email...{0}", Chr(13) & Chr(10)))
 
         comVal.CommandText = "SELECT  IIF(Instr(1,[EMail],' '),'Invalid School E-Mail',IIF(Instr(1,[EMail],'/') or Instr(1,[EMail],'\'),'Invalid School E-Mail',IIF(Instr(1,[EMail],'www.'),'Invalid School E-Mail',IIF(Instr(1,[EMail],'.'),IIF(Instr(1,[EMail],'@'),'','Invalid School E-Mail'),'Invalid School E-Mail')))) AS Problem FROM(General_Info)"
         If (conSub.State <> ConnectionState.Open) Then
@@ -407,30 +407,30 @@ FinalMessage:
             pbLP.Image = My.Resources.Res.okNot
             allGood = False
             isEmailValid = False
-            bwZerk.ReportProgress(1, String.Format("Email Address: Missing!{0}", Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(1, String.Format("Email Address: Missing!{0}", Chr(13) & Chr(10)))
         Else
-            bwZerk.ReportProgress(2, String.Format("Email Address: Successful!{0}", Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(2, String.Format("Email Address: Successful!{0}", Chr(13) & Chr(10)))
 
         End If
-        bwZerk.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
+        bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
 
     End Sub
     Private Sub val_FSschoolEmail()
 
-        bwZerk.ReportProgress(0, String.Format("Validating @fsschoolspotal Email...{0}", Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating @fsschoolspotal Email...{0}", Chr(13) & Chr(10)))
 
         If (conSub.State <> ConnectionState.Open) Then
             conSub.Open()
         End If
         ' Null is mapped to '' so StartsWith below works on an empty address.
-        Dim comEduvState As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT  IIF([EMail] Is Null, '', [Email]) AS Email FROM(General_Info)", conSub)
-        Dim comEduvAltState As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT  IIF([EMailAlt] Is Null, '', [EmailAlt]) AS EmailAlt FROM(General_Info)", conSub)
-        Dim comEmState As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT EmisCode FROM(General_Info)", conSub)
+        Dim comEmail As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT  IIF([EMail] Is Null, '', [Email]) AS Email FROM(General_Info)", conSub)
+        Dim comEmailAlt As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT  IIF([EMailAlt] Is Null, '', [EmailAlt]) AS EmailAlt FROM(General_Info)", conSub)
+        Dim comEmis As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT EmisCode FROM(General_Info)", conSub)
 
-        Dim strEMIS = comEmState.ExecuteScalar()
+        Dim strEMIS = comEmis.ExecuteScalar()
 
-        Dim strEmail = comEduvState.ExecuteScalar()
-        Dim strEmailAlt = comEduvAltState.ExecuteScalar()
+        Dim strEmail = comEmail.ExecuteScalar()
+        Dim strEmailAlt = comEmailAlt.ExecuteScalar()
 
         If (Not conSub.State = ConnectionState.Closed) Then
             conSub.Close()
@@ -445,9 +445,9 @@ FinalMessage:
                 pbLP.Image = My.Resources.Res.okNot
                 allGood = False
                 isEmailValid = False
-                bwZerk.ReportProgress(1, String.Format("Email Address: Invalid fsschoolsportal email address!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(1, String.Format("Email Address: Invalid fsschoolsportal email address!{0}", Chr(13) & Chr(10)))
             Else
-                bwZerk.ReportProgress(2, String.Format("Email Address: Successful!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(2, String.Format("Email Address: Successful!{0}", Chr(13) & Chr(10)))
             End If
         End If
 
@@ -457,19 +457,19 @@ FinalMessage:
                 pbLP.Image = My.Resources.Res.okNot
                 allGood = False
                 isEmailValid = False
-                bwZerk.ReportProgress(1, String.Format("Email Alternative Address: Invalid fsschoolsportal email address!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(1, String.Format("Email Alternative Address: Invalid fsschoolsportal email address!{0}", Chr(13) & Chr(10)))
             Else
-                bwZerk.ReportProgress(2, String.Format("Email Alternative Address: Successful!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(2, String.Format("Email Alternative Address: Successful!{0}", Chr(13) & Chr(10)))
             End If
         End If
 
 
-        bwZerk.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
+        bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
 
     End Sub
 
     'Progress messages
-    Private Sub bwZip_ProgressChanged(sender As Object, e As ProgressChangedEventArgs) Handles bwZerk.ProgressChanged
+    Private Sub bwValidate_ProgressChanged(sender As Object, e As ProgressChangedEventArgs) Handles bwValidate.ProgressChanged
         Try
             ' Progress codes pick the log style: 0 black, 1 red (failure), 2 green (pass), 3
             ' orange (setup), 98 green banner, 99 red banner; any other code (4, 10) is dark grey.
@@ -500,12 +500,12 @@ FinalMessage:
             'Ignore
         End Try
     End Sub
-    Private Sub bwZip_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles bwZerk.RunWorkerCompleted
+    Private Sub bwValidate_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles bwValidate.RunWorkerCompleted
         pbCancel.Enabled = False
         pbCancel.Image = My.Resources.Res.EOBtnCancelGrey
         pbOK.Enabled = True
         pbOK.Image = My.Resources.Res.EOBtnOK
-        If allShit Then
+        If setupFailed Then
             diaResult = vbAbort
             Text = "Error Occurred"
             pbLoader.Image = My.Resources.Res.cx70
@@ -516,7 +516,6 @@ FinalMessage:
             Text = "Validation Passed"
             diaResult = vbOK
             pbLoader.Image = My.Resources.Res.cc70
-            diaResult = vbOK
 
             Me.DialogResult = CInt(diaResult)
             Close()
@@ -567,7 +566,7 @@ FinalMessage:
         goValidate = 0
 
         Try
-            bwZerk.Dispose()
+            bwValidate.Dispose()
         Catch
         End Try
 
@@ -575,8 +574,7 @@ FinalMessage:
     Private Function CountFails(sInfo As String) As Integer
         ' The word boundaries and case-sensitive match mean "Failed" inside other words, or
         ' "FAILED", is not counted.
-        Dim count As MatchCollection = Regex.Matches(sInfo, "\bFailed\b")
-        Return count.Count
+        Return Regex.Matches(sInfo, "\bFailed\b").Count
     End Function
 
     Private Sub pbOK_Click(sender As Object, e As EventArgs) Handles pbOK.Click
