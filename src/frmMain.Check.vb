@@ -221,7 +221,7 @@ Partial Public Class frmMain
 
                             CType(repo.ReportDefinition.ReportObjects("txtSignDate"), TextObject).Text = CStr(Now())
 
-                            CType(repo.ReportDefinition.ReportObjects("txtSignature"), TextObject).Text = CStr(Chr(254))
+                            CType(repo.ReportDefinition.ReportObjects("txtSignature"), TextObject).Text = Chr(254)
                         Else
                             DSign.Value = ""
                             repo.ParameterFields("DigiSign").CurrentValues.Add(DSign)

@@ -169,7 +169,7 @@ Public Class frmValidate
                                         End Select
                                     End Sub)
                                 Else
-                                    bwValidate.ReportProgress(10, String.Format("Skipping: {0}{1}", dsFTP.Tables("dtSubReq").Rows(i).Item("PCode"), Chr(13) & Chr(10)))
+                                    bwValidate.ReportProgress(10, String.Format("Skipping: {0}{1}", dsFTP.Tables("dtSubReq").Rows(i).Item("PCode"), vbCrLf))
                                     dsFTP.Tables("dtSubReq").Rows(i).Delete()
                                     ' Stepping i back makes the next pass look at the row that
                                     ' moves into this index once the current one is removed.
@@ -286,7 +286,7 @@ FinalMessage:
     Dim comVal As New OleDbCommand()
     Private Sub val_Selects(ByRef pb As PictureBox, ByRef lbl As Label, aCat As String, aCol As String)
         pb.Image = My.Resources.Res.okNotOrange
-        bwValidate.ReportProgress(0, String.Format("Validating {0}...{1}", aCat, Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating {0}...{1}", aCat, vbCrLf))
 
         ' Selects is queried once and shared by NS, NM and MM. Each check then reads only its own
         ' column from row 0.
@@ -308,17 +308,17 @@ FinalMessage:
         If (DSAttInfo.Tables("Selects").Rows.Count = 0) Then
             pb.Image = My.Resources.Res.ok
             lbl.ForeColor = Color.Green
-            bwValidate.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, vbCrLf))
         Else
             If (DSAttInfo.Tables("Selects").Rows(0)(aCol) > 0) Then
                 pb.Image = My.Resources.Res.okNot
                 lbl.ForeColor = Color.Red
                 allGood = False
-                bwValidate.ReportProgress(1, String.Format("{0}: Failed!{1}", aCat, Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(1, String.Format("{0}: Failed!{1}", aCat, vbCrLf))
             Else
                 pb.Image = My.Resources.Res.ok
                 lbl.ForeColor = Color.Green
-                bwValidate.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, vbCrLf))
             End If
         End If
         bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
@@ -326,7 +326,7 @@ FinalMessage:
     End Sub
     Private Sub val_LearnStaffEddAtt(ByRef pb As PictureBox, ByRef lbl As Label, ByRef AttGood As Boolean, aCat As String)
         pb.Image = My.Resources.Res.okNotOrange
-        bwValidate.ReportProgress(0, String.Format("Validating {0}...{1}", aCat, Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating {0}...{1}", aCat, vbCrLf))
         ' The attendance tables are filled once and shared by LAT, EAT and SAT. Each later call
         ' only reads the flag it was given.
         If Not checkedAtt Then
@@ -336,12 +336,12 @@ FinalMessage:
         If AttGood Then
             pb.Image = My.Resources.Res.ok
             lbl.ForeColor = Color.Green
-            bwValidate.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(2, String.Format("{0}: Successful!{1}", aCat, vbCrLf))
         Else
             pb.Image = My.Resources.Res.okNot
             allGood = False
             lbl.ForeColor = Color.Red
-            bwValidate.ReportProgress(1, String.Format("{0}: Failed!{1}", aCat, Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(1, String.Format("{0}: Failed!{1}", aCat, vbCrLf))
         End If
         bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
 
@@ -349,7 +349,7 @@ FinalMessage:
     Private Sub val_Promotions()
 
         pbLP.Image = My.Resources.Res.okNotOrange
-        bwValidate.ReportProgress(0, String.Format("Validating Learner Promotions...{0}", Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating Learner Promotions...{0}", vbCrLf))
 
         comVal.CommandText = "SELECT Max(Promotions.YearPromoted) AS YIP" & " FROM Promotions"
         If (conSub.State <> ConnectionState.Open) Then
@@ -366,24 +366,24 @@ FinalMessage:
         If (_LatestPromotions = _SubYear) Then
             pbLP.Image = My.Resources.Res.ok
             lblLP.ForeColor = Color.Green
-            bwValidate.ReportProgress(2, String.Format("Learner Promotions: Successful!{0}", Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(2, String.Format("Learner Promotions: Successful!{0}", vbCrLf))
         ElseIf (_LatestPromotions < _SubYear) Then
             If (_SubFolder.ToLower.Contains("january") Or _SubFolder.ToLower.Contains("february")) And CInt(_LatestPromotions) = (CInt(_SubYear) - 1) Then
                 pbLP.Image = My.Resources.Res.ok
                 lblLP.ForeColor = Color.Green
-                bwValidate.ReportProgress(2, String.Format("Learner {0} Promotions: Successful!{1}", CInt(_SubYear) - 1, Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(2, String.Format("Learner {0} Promotions: Successful!{1}", CInt(_SubYear) - 1, vbCrLf))
             Else
                 pbLP.Image = My.Resources.Res.okNot
                 lblLP.ForeColor = Color.Red
                 allGood = False
-                bwValidate.ReportProgress(1, String.Format("Learner Promotions: Failed - Not Done!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(1, String.Format("Learner Promotions: Failed - Not Done!{0}", vbCrLf))
 
             End If
         Else
             pbLP.Image = My.Resources.Res.okNot
             lblLP.ForeColor = Color.Red
             allGood = False
-            bwValidate.ReportProgress(1, String.Format("Learner Promotions: Failed - Future Promotions Done!{0}", Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(1, String.Format("Learner Promotions: Failed - Future Promotions Done!{0}", vbCrLf))
 
         End If
         bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
@@ -392,7 +392,7 @@ FinalMessage:
     Private Sub val_Email()
 
         pbLP.Image = My.Resources.Res.okNotOrange
-        bwValidate.ReportProgress(0, String.Format("Validating School Email...{0}", Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating School Email...{0}", vbCrLf))
 
         comVal.CommandText = "SELECT  IIF(Instr(1,[EMail],' '),'Invalid School E-Mail',IIF(Instr(1,[EMail],'/') or Instr(1,[EMail],'\'),'Invalid School E-Mail',IIF(Instr(1,[EMail],'www.'),'Invalid School E-Mail',IIF(Instr(1,[EMail],'.'),IIF(Instr(1,[EMail],'@'),'','Invalid School E-Mail'),'Invalid School E-Mail')))) AS Problem FROM(General_Info)"
         If (conSub.State <> ConnectionState.Open) Then
@@ -407,9 +407,9 @@ FinalMessage:
             pbLP.Image = My.Resources.Res.okNot
             allGood = False
             isEmailValid = False
-            bwValidate.ReportProgress(1, String.Format("Email Address: Missing!{0}", Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(1, String.Format("Email Address: Missing!{0}", vbCrLf))
         Else
-            bwValidate.ReportProgress(2, String.Format("Email Address: Successful!{0}", Chr(13) & Chr(10)))
+            bwValidate.ReportProgress(2, String.Format("Email Address: Successful!{0}", vbCrLf))
 
         End If
         bwValidate.ReportProgress(4, "~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~" & vbNewLine)
@@ -417,7 +417,7 @@ FinalMessage:
     End Sub
     Private Sub val_FSschoolEmail()
 
-        bwValidate.ReportProgress(0, String.Format("Validating @fsschoolspotal Email...{0}", Chr(13) & Chr(10)))
+        bwValidate.ReportProgress(0, String.Format("Validating @fsschoolspotal Email...{0}", vbCrLf))
 
         If (conSub.State <> ConnectionState.Open) Then
             conSub.Open()
@@ -445,9 +445,9 @@ FinalMessage:
                 pbLP.Image = My.Resources.Res.okNot
                 allGood = False
                 isEmailValid = False
-                bwValidate.ReportProgress(1, String.Format("Email Address: Invalid fsschoolsportal email address!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(1, String.Format("Email Address: Invalid fsschoolsportal email address!{0}", vbCrLf))
             Else
-                bwValidate.ReportProgress(2, String.Format("Email Address: Successful!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(2, String.Format("Email Address: Successful!{0}", vbCrLf))
             End If
         End If
 
@@ -457,9 +457,9 @@ FinalMessage:
                 pbLP.Image = My.Resources.Res.okNot
                 allGood = False
                 isEmailValid = False
-                bwValidate.ReportProgress(1, String.Format("Email Alternative Address: Invalid fsschoolsportal email address!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(1, String.Format("Email Alternative Address: Invalid fsschoolsportal email address!{0}", vbCrLf))
             Else
-                bwValidate.ReportProgress(2, String.Format("Email Alternative Address: Successful!{0}", Chr(13) & Chr(10)))
+                bwValidate.ReportProgress(2, String.Format("Email Alternative Address: Successful!{0}", vbCrLf))
             End If
         End If
 
@@ -511,7 +511,7 @@ FinalMessage:
             pbLoader.Image = My.Resources.Res.cx70
             rtbInfo.SelectionColor = Color.Red
             rtbInfo.SelectionFont = New Font(rtbInfo.Font, FontStyle.Bold)
-            rtbInfo.AppendText(Chr(13) & Chr(10) & "An Error occured, please contact EMIS" & Chr(13) & Chr(10))
+            rtbInfo.AppendText(vbCrLf & "An Error occured, please contact EMIS" & vbCrLf)
         ElseIf (Not e.Cancelled And e.Error Is Nothing And allGood) Then
             Text = "Validation Passed"
             diaResult = vbOK
@@ -526,19 +526,19 @@ FinalMessage:
             pbLoader.Image = My.Resources.Res.cx70
             rtbInfo.SelectionColor = Color.Red
             rtbInfo.SelectionFont = New Font(rtbInfo.Font, FontStyle.Bold)
-            rtbInfo.AppendText("You will not be able to submit unless the errors are corrected." & Chr(13) & Chr(10))
+            rtbInfo.AppendText("You will not be able to submit unless the errors are corrected." & vbCrLf)
 
             rtbInfo.SelectionColor = Color.Maroon
             ' CountFails counts the whole word "Failed" in the log. E-mail failures are logged
             ' without that word, so a lone promotions failure gets the shorter promotions-only
             ' steps.
             If (CountFails(rtbInfo.Text) = 1 And rtbInfo.Text.Contains("Learner Promotions: Failed")) Then
-                rtbInfo.AppendText(" 1. Please first Process the Learner Promotions" & Chr(13) & Chr(10) & " 2. Deploy the Database from SA-SAMS/LURITS" & Chr(13) & Chr(10) & " 3. Retry the Submission")
+                rtbInfo.AppendText(" 1. Please first Process the Learner Promotions" & vbCrLf & " 2. Deploy the Database from SA-SAMS/LURITS" & vbCrLf & " 3. Retry the Submission")
             Else
                 ' det is the number of the next step: 3 normally, 4 when the promotions step is
                 ' inserted. The last two steps are then 3-4 or 4-5.
                 Dim det As Int16 = 3
-                rtbInfo.AppendText(" 1. Please first run the Errors and Omissions Report" & Chr(13) & Chr(10) & " 2. Check and Correct the Errors marked with a Red Dot ")
+                rtbInfo.AppendText(" 1. Please first run the Errors and Omissions Report" & vbCrLf & " 2. Check and Correct the Errors marked with a Red Dot ")
                 ' The box is made writable only long enough to paste the red-dot image through the
                 ' clipboard; this replaces what the clipboard held.
                 rtbInfo.ReadOnly = False
@@ -548,11 +548,11 @@ FinalMessage:
                 rtbInfo.AppendText(Environment.NewLine)
                 rtbInfo.SelectionColor = Color.Maroon
                 If (rtbInfo.Text.Contains("Learner Promotions: Failed")) Then
-                    rtbInfo.AppendText(" 3. Process the Learner Promotions" & Chr(13) & Chr(10))
+                    rtbInfo.AppendText(" 3. Process the Learner Promotions" & vbCrLf)
                     det = 4
                 End If
                 rtbInfo.SelectionColor = Color.Maroon
-                rtbInfo.AppendText(String.Format(" {0}. Deploy the Database from SA-SAMS/LURITS{1} {2}. Retry the Submission", det, Chr(13) & Chr(10), det + 1))
+                rtbInfo.AppendText(String.Format(" {0}. Deploy the Database from SA-SAMS/LURITS{1} {2}. Retry the Submission", det, vbCrLf, det + 1))
             End If
             diaResult = vbAbort
 

@@ -87,7 +87,7 @@ Module modWarehouse
                 'Just for testing purposes!
                 thePath = System.AppDomain.CurrentDomain.BaseDirectory
             End If
-            eMess += ex.Message & vbCr + vbLf
+            eMess += ex.Message & vbCrLf
             Return False
         End Try
     End Function
@@ -124,7 +124,7 @@ Module modWarehouse
             Return True
 
         Catch ex As Exception
-            eMess += ex.Message & vbCr + vbLf
+            eMess += ex.Message & vbCrLf
             Return False
         End Try
     End Function
@@ -207,9 +207,9 @@ Module modWarehouse
             SmtpServer.Send(eMail)
 
             If vMail Or vAlt Then
-                eMess += "Mail SENT" & vbCr + vbLf
+                eMess += "Mail SENT" & vbCrLf
             Else
-                eMess += "E-Mailed to Trainer only!" & vbCr + vbLf
+                eMess += "E-Mailed to Trainer only!" & vbCrLf
             End If
 
 
@@ -236,7 +236,7 @@ As Boolean
 
             If thePath.Length > 0 Then
                 'Add an error line
-                msg &= vbCr + vbLf & "----------------------------------------------------------------" & vbCr + vbLf & vbCr + vbLf
+                msg &= vbCrLf & "----------------------------------------------------------------" & vbCrLf & vbCrLf
 
                 ' Create or append to errors.txt in EO folder.
                 Dim fs As New System.IO.FileStream(thePath & IO.Path.DirectorySeparatorChar & eoFolder & IO.Path.DirectorySeparatorChar & "Errors.txt", System.IO.FileMode.Append, System.IO.FileAccess.Write, System.IO.FileShare.ReadWrite)
