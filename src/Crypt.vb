@@ -66,18 +66,18 @@ Public Module Crypt
     Public Function DC(ByVal qString As String) As String
 
         Dim ldbyt() As Byte
-        Dim ldesPro As New _
+        Dim ldesCrypto As New _
                                 TripleDESCryptoServiceProvider()
-        Dim lmhaMnd5 As New _
+        Dim lhashMD5 As New _
                                 MD5CryptoServiceProvider()
         Try
 
             ldbyt = Convert.FromBase64String(qString)
 
-            ldesPro.Key = lmhaMnd5.ComputeHash(UTF8Encoding.ASCII.GetBytes(lscryptoKey))
-            ldesPro.IV = lbtVector
+            ldesCrypto.Key = lhashMD5.ComputeHash(UTF8Encoding.ASCII.GetBytes(lscryptoKey))
+            ldesCrypto.IV = lbtVector
 
-            DC = UTF8Encoding.UTF8.GetString(ldesPro.CreateDecryptor().TransformFinalBlock(ldbyt, 0, ldbyt.Length))
+            DC = UTF8Encoding.UTF8.GetString(ldesCrypto.CreateDecryptor().TransformFinalBlock(ldbyt, 0, ldbyt.Length))
 
         Catch loEx As Exception
 
@@ -92,11 +92,11 @@ Public Module Crypt
 
         Finally
 
-            ldesPro.Clear()
-            lmhaMnd5.Clear()
+            ldesCrypto.Clear()
+            lhashMD5.Clear()
 
-            ldesPro = Nothing
-            lmhaMnd5 = Nothing
+            ldesCrypto = Nothing
+            lhashMD5 = Nothing
 
         End Try
 

@@ -330,7 +330,7 @@ Partial Public Class frmMain
                 'The previous report listed each Learner twice, once for each school.  Each record was very similar (just different SchoolName for each record).
                 'This was because the query was just listing records from Learner_Info.  Now that information has been moved to a different database (from DESTATSData to DESTATSHistoric),
                 'the query joins to vw_LatestImportAllYears.  Added OEMIS as the first column to exclude the current school.
-                cmdDuplicates.CommandText = "SELECT        vw_LatestImportAllYears.Computer AS OEMIS, vw_LatestImportAllYears.SchoolName AS OSchoolName, vw_LatestImportAllYears.[Tel_Code:] + vw_LatestImportAllYears.[Tel_No:] AS OTel, vw_LatestImportAllYears.EMail as OEMail, Learner_Info.Status as OStatus, Learner_Info.FName as OFName,  Learner_Info.SName as  OSName, Learner_Info.IDNo as OIDNo, Learner_Info.TheDate as ORegDate, Learner_Info.Grade as OGrade, vw_LatestImportAllYears.ImportYear as OImportYear, vw_LatestImportAllYears.ImportMonth as OImportMonth, vw_LatestImportAllYears.ImportDate as OImportDate  FROM Learner_Info INNER JOIN vw_LatestImportAllYears ON Learner_Info.ImportYear = vw_LatestImportAllYears.ImportYear AND Learner_Info.EmisCode = vw_LatestImportAllYears.Computer AND  Learner_Info.ImportMonth = vw_LatestImportAllYears.ImportMonth  WHERE        (Learner_Info.Status = N'C') AND (vw_LatestImportAllYears.Computer <> @EMIS) AND (Learner_Info.IDNo IN (" & iKnow & "))  ORDER BY Learner_Info.IDNo"
+                cmdDuplicates.CommandText = "SELECT        vw_LatestImportAllYears.Computer AS OEMIS, vw_LatestImportAllYears.SchoolName AS OSchoolName, vw_LatestImportAllYears.[Tel_Code:] + vw_LatestImportAllYears.[Tel_No:] AS OTel, vw_LatestImportAllYears.EMail as OEMail, Learner_Info.Status as OStatus, Learner_Info.FName as OFName,  Learner_Info.SName as  OSName, Learner_Info.IDNo as OIDNo, Learner_Info.TheDate as ORegDate, Learner_Info.Grade as OGrade, vw_LatestImportAllYears.ImportYear as OImportYear, vw_LatestImportAllYears.ImportMonth as OImportMonth, vw_LatestImportAllYears.ImportDate as OImportDate  FROM Learner_Info INNER JOIN vw_LatestImportAllYears ON Learner_Info.ImportYear = vw_LatestImportAllYears.ImportYear AND Learner_Info.EmisCode = vw_LatestImportAllYears.Computer AND  Learner_Info.ImportMonth = vw_LatestImportAllYears.ImportMonth  WHERE        (Learner_Info.Status = N'C') AND (vw_LatestImportAllYears.Computer <> @EMIS) AND (Learner_Info.IDNo IN (" & duplicateIDs & "))  ORDER BY Learner_Info.IDNo"
 
                 cmdDuplicates.Parameters.AddWithValue("EMIS", emis)
             End If
@@ -406,7 +406,7 @@ Partial Public Class frmMain
     End Sub
     Private Sub pbBrowse_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pbBrowse.MouseDown
         If sender.Enabled = True Then
-            sender.Image = My.Resources.Res.EOBtnBmall
+            sender.Image = My.Resources.Res.EOBtnBsmall
         End If
     End Sub
     Private Sub pbBrowse_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pbBrowse.MouseUp

@@ -15,8 +15,8 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Sub pbCheck_Warehouse()
-        Dim theMatched As Boolean = False
-        Dim thMatched As Boolean = False
+        Dim mailMatched As Boolean = False
+        Dim altMailMatched As Boolean = False
         Try
             eMess = tbDB.Text & vbNewLine
             ' The test is case-sensitive, so a path ending in ".MDB" is rejected.
@@ -75,8 +75,8 @@ Partial Public Class frmMain
                                     End If
                                 Catch
                                 End Try
-                                theMatched = Regex.IsMatch(theMail, "^(([A-Za-z0-9]+_+)|([A-Za-z0-9]+\-+)|([A-Za-z0-9]+\.+)|([A-Za-z0-9]+\++))*[A-Za-z0-9]+@((\w+\-+)|(\w+\.))*\w{1,63}\.[a-zA-Z]{2,6}$")
-                                thMatched = Regex.IsMatch(theMailAlt, "^(([A-Za-z0-9]+_+)|([A-Za-z0-9]+\-+)|([A-Za-z0-9]+\.+)|([A-Za-z0-9]+\++))*[A-Za-z0-9]+@((\w+\-+)|(\w+\.))*\w{1,63}\.[a-zA-Z]{2,6}$")
+                                mailMatched = Regex.IsMatch(theMail, "^(([A-Za-z0-9]+_+)|([A-Za-z0-9]+\-+)|([A-Za-z0-9]+\.+)|([A-Za-z0-9]+\++))*[A-Za-z0-9]+@((\w+\-+)|(\w+\.))*\w{1,63}\.[a-zA-Z]{2,6}$")
+                                altMailMatched = Regex.IsMatch(theMailAlt, "^(([A-Za-z0-9]+_+)|([A-Za-z0-9]+\-+)|([A-Za-z0-9]+\.+)|([A-Za-z0-9]+\++))*[A-Za-z0-9]+@((\w+\-+)|(\w+\.))*\w{1,63}\.[a-zA-Z]{2,6}$")
                                 getInfo(spLearnersQ(SpecSchool), dt_OmissionsQ.Tables("LearnersQ"))
                                 getInfo(spLearnersQCur(SpecSchool), dt_OmissionsQ.Tables("LearnersQCur"))
                                 getInfo(spSAMSPatchVer, dt_OmissionsQ.Tables("SAMSPatchVer"))
@@ -128,17 +128,17 @@ Partial Public Class frmMain
                                     Dim key(0) As Object
                                     ' "''" marks the list as empty. After IDs A and B the list
                                     ' reads 'A','B'.
-                                    iKnow = "''"
+                                    duplicateIDs = "''"
                                     For Each theRows As DataRow In dt_OmissionsQ.Tables("DuplicatesSchool").Rows
                                         Dim findr As DataRow
                                         key(0) = theRows("IDNo")
                                         findr = dt_OmissionsQ.Tables("DuplicatesWarehouse").Rows.Find(key)
                                         If Not findr Is Nothing Then
                                             dt_OmissionsQ.Tables("DuplicatesLearners").ImportRow(theRows)
-                                            If Not iKnow = "''" Then
-                                                iKnow = String.Format("{0},'{1}'", iKnow, findr("IDNo"))
+                                            If Not duplicateIDs = "''" Then
+                                                duplicateIDs = String.Format("{0},'{1}'", duplicateIDs, findr("IDNo"))
                                             Else
-                                                iKnow = String.Format("'{0}'", findr("IDNo"))
+                                                duplicateIDs = String.Format("'{0}'", findr("IDNo"))
                                             End If
                                         End If
                                     Next
@@ -218,7 +218,7 @@ Partial Public Class frmMain
                                 ' thePath\eoFolder.
                                 theReport.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, thePath & IO.Path.DirectorySeparatorChar & eoFolder & IO.Path.DirectorySeparatorChar & theDB.Replace(".mdb", ".pdf"))
 
-                                sendMail(thePath & IO.Path.DirectorySeparatorChar & eoFolder & IO.Path.DirectorySeparatorChar & theDB.Replace(".mdb", ".pdf"), theMatched, thMatched)
+                                sendMail(thePath & IO.Path.DirectorySeparatorChar & eoFolder & IO.Path.DirectorySeparatorChar & theDB.Replace(".mdb", ".pdf"), mailMatched, altMailMatched)
 
                             End If
                         Else

@@ -95,7 +95,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Holds two apostrophe characters, not an empty string.
     ''' </summary>
-    Dim iKnow As String = "''"
+    Dim duplicateIDs As String = "''"
 
     ''' <summary>
     ''' Every WithEvents control field stays Nothing until InitializeComponent has run.

@@ -202,7 +202,7 @@ Module modWarehouse
             SmtpServer.EnableSsl = True
 
             'Accepts only trusted certificates issued for the server address
-            Net.ServicePointManager.ServerCertificateValidationCallback = AddressOf AcceptAllCertifications
+            Net.ServicePointManager.ServerCertificateValidationCallback = AddressOf AcceptTrustedCertificates
 
             SmtpServer.Send(eMail)
 
@@ -222,8 +222,8 @@ Module modWarehouse
         End Try
 
     End Sub
-    Public Function AcceptAllCertifications(ByVal sender As Object,
-ByVal certification As System.Security.Cryptography.X509Certificates.X509Certificate,
+    Public Function AcceptTrustedCertificates(ByVal sender As Object,
+ByVal certificate As System.Security.Cryptography.X509Certificates.X509Certificate,
 ByVal chain As System.Security.Cryptography.X509Certificates.X509Chain,
 ByVal sslPolicyErrors As System.Net.Security.SslPolicyErrors) _
 As Boolean

@@ -154,9 +154,9 @@ Namespace My.Resources
             End Get
         End Property
         
-        Friend Shared ReadOnly Property EOBtnBmall() As System.Drawing.Bitmap
+        Friend Shared ReadOnly Property EOBtnBsmall() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("EOBtnBmall", resourceCulture)
+                Dim obj As Object = ResourceManager.GetObject("EOBtnBsmall", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
