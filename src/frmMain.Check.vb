@@ -136,9 +136,8 @@ Partial Public Class frmMain
                         checkAttendance(DS.Tables("EduStaffAttWeekly"), DS.Tables("LearnerAttClass"), True, False) 'last false (for learners)
                         '------------special school changes for subjects--------------------
                         status("Checking SBA Marks...", 4, True) ' '==========================SBAQ
-                        ' CDate throws if endDate cannot be converted to a date. Only the year is
-                        ' passed on.
-                        getInfo(spSBAQ(False), DS.Tables("SBAQ"), False, CStr(Year(CDate(endDate))), False)
+                        ' Only the year of endDate is passed on.
+                        getInfo(spSBAQ(False), DS.Tables("SBAQ"), False, CStr(Year(endDate)), False)
 
                         '============================================
                         ''dont show subjects for indie and special
@@ -195,7 +194,7 @@ Partial Public Class frmMain
                         '=================Everything set and report is pretty==========================
                         repo.SetDataSource(DS)
                         ' Shows Major.Minor.Build only; Revision is left out.
-                        repo.SummaryInfo.ReportComments = "v" & CStr(My.Application.Info.Version.Major) & "." & CStr(My.Application.Info.Version.Minor) & "." & CStr(My.Application.Info.Version.Build)
+                        repo.SummaryInfo.ReportComments = "v" & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
 
                         ' The viewer keeps a reference to repo, so the parameter and text changes
                         ' below still show when frmRepView opens.

@@ -38,10 +38,10 @@ Partial Public Class frmMain
         cmdAtt.Connection = conn
 
         sDateES = CDate(Year(Now) & "/01/01")
-        endDateES = CDate(endDate).AddDays(-14)
+        endDateES = endDate.AddDays(-14)
 
         sDateL = CDate(Year(Now) & "/01/01")
-        endDateLearners = CDate(endDate).AddDays(-14)
+        endDateLearners = endDate.AddDays(-14)
 
         dtAttSub = New DataTable
 

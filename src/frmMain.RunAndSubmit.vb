@@ -66,12 +66,12 @@ Partial Public Class frmMain
             Dim NewerVersion As Boolean = False
             Dim ESversion As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
             Dim newestES As String
-            Dim wRequest As Object = CType(HttpWebRequest.Create("http://www.portal.example/EMISPortal/EOVersion.txt"), HttpWebRequest)
+            Dim wRequest As HttpWebRequest = HttpWebRequest.Create("http://www.portal.example/EMISPortal/EOVersion.txt")
             ' The timeout is 15000 ms, which is 15 seconds. If it expires, GetResponse throws, and
             ' the outer Catch reports the error.
-            wRequest.timeout = 15000
-            Dim wResponse As Object = CType(wRequest.GetResponse, HttpWebResponse)
-            Dim wStream As Stream = CType(wResponse.GetResponseStream, Stream)
+            wRequest.Timeout = 15000
+            Dim wResponse As HttpWebResponse = wRequest.GetResponse
+            Dim wStream As Stream = wResponse.GetResponseStream
             newestES = ""
             Using wReader As New StreamReader(wStream)
                 newestES = wReader.ReadToEnd

@@ -264,9 +264,9 @@ Partial Public Class frmMain
             Dim theReq As HttpWebRequest = WebRequest.Create(sUrl)
             ' The timeout is in milliseconds, so 15000 is 15 seconds.
             theReq.Timeout = 15000
-            Dim REsp As HttpWebResponse = theReq.GetResponse
+            Dim resp As HttpWebResponse = theReq.GetResponse
 
-            Dim theStr As Stream = REsp.GetResponseStream
+            Dim theStr As Stream = resp.GetResponseStream
             Dim theVer As String = ""
             Using theReader As New StreamReader(theStr)
                 theVer = theReader.ReadLine
