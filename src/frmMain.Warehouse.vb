@@ -27,7 +27,7 @@ Partial Public Class frmMain
                     If Not dt_OmissionsQ Is Nothing Then
                         dt_OmissionsQ.Tables.Clear()
                     End If
-                    ' The report bound at 181 and the lookups below find these tables by name, so
+                    ' The report and the lookups below find these tables by name, so
                     ' renaming one breaks both.
                     dt_OmissionsQ.Tables.Add("MainQ")
                     dt_OmissionsQ.Tables.Add("SAMSPatchVer")
