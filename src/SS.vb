@@ -8,7 +8,7 @@ Public NotInheritable Class SS
         frmMain.niDA.Dispose()
     End Sub
 
-    Private Sub SplashScreen1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub SS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' With exactly one command-line argument the fade is skipped; otherwise frmMain.tmr fades
         ' in from opacity 0.05.
         If My.Application.CommandLineArgs.Count = 1 Then

@@ -195,7 +195,7 @@ Module modWarehouse
             ' SMTP SERVER....
             Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 
-            Dim SmtpServer As Object = New System.Net.Mail.SmtpClient(My.Settings.SMTPServer)
+            Dim SmtpServer As New System.Net.Mail.SmtpClient(My.Settings.SMTPServer)
             SmtpServer.Port = 587
             SmtpServer.UseDefaultCredentials = False
             SmtpServer.Credentials = New Net.NetworkCredential("emis@province-schools.example", My.Settings.SMTPPassword)
